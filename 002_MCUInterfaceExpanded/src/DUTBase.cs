@@ -1211,7 +1211,7 @@ namespace MCUInterfaceExpanded
                         // get the register out of the setting
                         register reg = aReg.register[i];
                         // load the address of the register
-                        tempByte = ReadRegister(reg.addr); // address of the register, will not throw an exception if the device is not connected.
+                        tempByte = ReadRegister((int)reg.addr); // address of the register, will not throw an exception if the device is not connected.
 
                         theMask = reg.mask;	// get the mask
 
@@ -1288,7 +1288,7 @@ namespace MCUInterfaceExpanded
                         // get the register out of the setting
                         register reg = aReg.register[i];
                         // load the address of the register
-                        tempByte = ReadRegister(reg.addr); // address of the register
+                        tempByte = ReadRegister((int)reg.addr); // address of the register
                         theMask = reg.mask;	// get the mask
                         // This is the reverse of ReadSetting. The value is shifted down by lsb to
                         // get this register's slice, then up by startBit into its place. Example:
@@ -1302,7 +1302,7 @@ namespace MCUInterfaceExpanded
                         // two parts never overlap, so adding them gives the same result as OR.
                         // Example: tempByte 0xC3 with mask 0x3C gives (0xC3 & 0xC3) + 0x34 = 0xF7.
                         newByteShifted = (byte)(((~theMask) & tempByte) + (byte)tempLong); // have to add an additional byte conversion to properly cast the value correctly.
-                        WriteRegister(reg.addr, (byte)newByteShifted);	// write the value.  The WriteRegister() function only updates the local map if the device is not connected.
+                        WriteRegister((int)reg.addr, (byte)newByteShifted);	// write the value.  The WriteRegister() function only updates the local map if the device is not connected.
                     }
 
                 }

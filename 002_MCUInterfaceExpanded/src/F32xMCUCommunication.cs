@@ -838,14 +838,16 @@ namespace MCUInterfaceExpanded
             SerialNumber = 0,
             Description = 1,
             VendorID = 2,
-            ProductID = 3
+            ProductID = 3,
+            SingleConnectedDevice = SerialNumber
         };
 
         public enum CommunicationModeType
         {
             SingleWire = 0,
             SPI = 1,
-            I2C = 2
+            I2C = 2,
+            I2C_Master_8_Bit_Register = I2C
         };
     }
 }

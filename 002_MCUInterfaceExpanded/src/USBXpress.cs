@@ -40,6 +40,12 @@ namespace MCUInterfaceExpanded
         public const int SI_READ_TIMED_OUT = 0x0d;
         public const int SI_WRITE_TIMED_OUT = 0x0e;
 
+        /// <summary>The same status codes as an enum.</summary>
+        public enum SiRetcode
+        {
+            SI_SUCCESS = USBXpress.SI_SUCCESS
+        }
+
         // USBXPRESS CONSTANTS
         public const int SI_NO_OVERRUN = 0x00;    // No Overrun occurred.
         /// <summary>

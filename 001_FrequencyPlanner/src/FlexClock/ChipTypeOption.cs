@@ -14,5 +14,6 @@ namespace FlexClock
     Si5356B,
     Si5335,
     Si5351, 
+    Unknown
     };
 }

@@ -438,7 +438,7 @@ namespace FlexClock
             double value = -1;
             String key = "";
 
-            if (profile == Si5350FreqPlan.PllProfile.A)
+            if (profile == Si5350FreqPlan.PllProfile.PLLA)
                 key = "PLL A";
             else
                 key = "PLL B";

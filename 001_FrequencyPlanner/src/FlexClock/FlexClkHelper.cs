@@ -1703,7 +1703,7 @@ namespace FlexClock
             dut.WriteSetting("ID_EN_VDDB" + channel, outClk.isIDPoweredOn ? 0 : 1);
 
             // NOTE internal latch trigger:  The next statement MUST be set last in the list for the channel.
-            dut.SetID(channel, outClk.dividerID.w, outClk.dividerID.n, outClk.dividerID.d);
+            dut.SetID(channel, (long)outClk.dividerID.w, (long)outClk.dividerID.n, (long)outClk.dividerID.d);
         }
 
         /// <summary>
@@ -2511,7 +2511,12 @@ namespace FlexClock
             /// <summary>
             /// Narrow loop bandwidth for 100kHz jitter. 475 kHz.
             /// </summary>
-            Bw475k
+            Bw475k,
+
+            /// <summary>
+            /// Loop bandwidth of 975 kHz.
+            /// </summary>
+            Bw975k
         }
     }
 }

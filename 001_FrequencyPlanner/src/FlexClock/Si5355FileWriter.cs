@@ -4,7 +4,6 @@ using System.Text;
 using System.IO;
 using FrequencyPlanner;
 using MCUInterfaceExpanded;
-using FlexClockHelpers;
 
 namespace FlexClock
 {

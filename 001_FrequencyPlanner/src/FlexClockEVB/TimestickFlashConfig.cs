@@ -1,6 +1,5 @@
 using System;
 using MCUInterfaceExpanded;
-using FlexClockHelpers;
 using System.IO;
 using System.IO.Ports;
 using System.Windows.Forms;

@@ -1795,7 +1795,9 @@ namespace FrequencyPlanner
 		{
 			VCXO,
 			PLL,
-			Generator
+			Generator,
+			Disable,
+			Synthesizer
 		}
 	}
 }

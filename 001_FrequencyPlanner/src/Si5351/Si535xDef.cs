@@ -177,4 +177,15 @@ namespace Si5351
 			}
 		}
 	}
+
+	/// <summary>
+	/// The source codes of a clock output (CLKx_SRC, the drvN_clksel setting); 3 is the channel's
+	/// own multisynth.
+	/// </summary>
+	public enum Si535xOutputClockSource
+	{
+		Xo = 0,
+		ClkIn = 1,
+		Fs0 = 2
+	}
 }
