@@ -444,6 +444,7 @@ public class Si5351SettingName
     public const string int_id2 = "int_id2";
     public const string int_id3 = "int_id3";
     public const string ecc_err_location = "ecc_err_location";
+    public const string REG_STORE_NVM_TO_FLASH = "reg_store_nvm_to_flash";
 
     /// <summary>
     /// Returns the fixed text name for a BitField51 value. The result is never null: every case
@@ -803,6 +804,7 @@ public class Si5351SettingName
             case BitField51.int_id2: return Si5351SettingName.int_id2;
             case BitField51.int_id3: return Si5351SettingName.int_id3;
             case BitField51.ecc_err_location: return Si5351SettingName.ecc_err_location;
+            case BitField51.REG_STORE_NVM_TO_FLASH: return Si5351SettingName.REG_STORE_NVM_TO_FLASH;
             // This is where unlisted values land. The empty string lets callers show or compare
             // the result without a null check, but they must treat it as "no known name", not as
             // the name of a real field.
