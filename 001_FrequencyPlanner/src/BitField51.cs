@@ -370,5 +370,6 @@ public enum BitField51 : int
     int_id1,
     int_id2,
     int_id3,
-    ecc_err_location
+    ecc_err_location,
+    REG_STORE_NVM_TO_FLASH
 }

@@ -138,7 +138,7 @@ Public Class ctlChannelAOnly
             ' Channels 6 and 7 reject frequencies below 75 kHz. On rejection, fout and the enabled
             ' box keep their old values.
             If ((channelNumber = 6) Or (channelNumber = 7)) AndAlso fGetFreq.NewOutputFrequencyHz.ConvertToDouble < 75000 Then
-                MsgBox("The output frequency on channel " & channelNumber.ToString & " cannot be less than 75kHz.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "ClockBuilder Desktop")
+                MsgBox("The output frequency on channel " & channelNumber.ToString & " cannot be less than 75kHz.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "ClockBuilder Desktop")
             Else
                 Me.cbxEnabled.Checked = True
                 fout = fGetFreq.NewOutputFrequencyHz
@@ -194,6 +194,35 @@ Public Class ctlChannelAOnly
 
         End If
     End Sub
+    ''' <summary>
+    ''' Fills the row from a plan read back from the registers. Those clocks and drivers are
+    ''' numbered by channel 0 to 7, so the row takes the ones with its own index.
+    ''' </summary>
+    Public Sub UpdateChannel(ByVal isSpreadEnabled As Boolean, ByVal outputClocks As FrequencyPlanner.Si5350OutputClockList, ByVal drivers As FrequencyPlanner.Si5350OutputDriverList)
+        Dim clk As FrequencyPlanner.Si5350OutputClock = Nothing
+        Dim drv As FrequencyPlanner.Si5350OutputDriver = Nothing
+        If outputClocks IsNot Nothing Then clk = outputClocks.GetChannelByNumber(indexNumber)
+        If drivers IsNot Nothing Then drv = drivers.GetDriverByNumber(indexNumber)
+
+        cbxUseSSC.Enabled = isSpreadEnabled
+        If clk IsNot Nothing Then cbxUseSSC.Checked = (clk.pllSource = FrequencyPlanner.Si5350OutputClock.PllLocation.PLLA)
+        cbxEnabled.Checked = clk IsNot Nothing AndAlso drv IsNot Nothing AndAlso Not drv.powerDown
+        ResetAnswers()
+        If clk Is Nothing OrElse drv Is Nothing Then Exit Sub
+
+        fout = If(clk.actualFout, clk.fout)
+        If fout IsNot Nothing Then tbxFreqA.Text = ctlChannelAOnly.PrintFout(fout)
+        fGetFreq.SetParameters(drv)
+        fGetFreq.DriveStrength = drv.driveStrength
+        fGetFreq.InitialPhaseOffset_ns = clk.phaseOffsetns
+        channelNumber = indexNumber
+        SetChannelName()
+        If cbxEnabled.Checked Then
+            pbxCheck.Visible = True
+            lblError.Text = clk.error.ToString("f3")
+        End If
+    End Sub
+
     Public Sub SetInputFreq(ByVal chipType As Si5351.Si535xDef, ByVal xtalFreq As FrequencyPlanner.RationalFraction, ByVal clkinFreq As FrequencyPlanner.RationalFraction)
         fGetFreq.SetInputFrequencies(channelNumber, chipType, xtalFreq, clkinFreq)
         ResetAnswers()

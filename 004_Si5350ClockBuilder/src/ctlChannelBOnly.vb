@@ -173,6 +173,38 @@ Public Class ctlChannelBOnly
 
     End Sub
 
+    ''' <summary>
+    ''' Fills the row from a plan read back from the registers. Those clocks and drivers are
+    ''' numbered by channel 0 to 7, so the row takes the ones with its own index.
+    ''' </summary>
+    Public Sub UpdateChannel(ByVal outputClocks As FrequencyPlanner.Si5350OutputClockList, ByVal drivers As FrequencyPlanner.Si5350OutputDriverList)
+        Dim clk As FrequencyPlanner.Si5350OutputClock = Nothing
+        Dim drv As FrequencyPlanner.Si5350OutputDriver = Nothing
+        If outputClocks IsNot Nothing Then clk = outputClocks.GetChannelByNumber(indexNumber)
+        If drivers IsNot Nothing Then drv = drivers.GetDriverByNumber(indexNumber)
+
+        If clk IsNot Nothing AndAlso clk.pllSource = FrequencyPlanner.Si5350OutputClock.PllLocation.PLLA Then
+            rbXtal.Checked = True
+        ElseIf clk IsNot Nothing Then
+            rbVCXO.Checked = True
+        End If
+        cbxEnabled.Checked = clk IsNot Nothing AndAlso drv IsNot Nothing AndAlso Not drv.powerDown
+        ResetAnswers()
+        If clk Is Nothing OrElse drv Is Nothing Then Exit Sub
+
+        fout = If(clk.actualFout, clk.fout)
+        If fout IsNot Nothing Then tbxFreqA.Text = ctlChannelAOnly.PrintFout(fout)
+        fGetFreq.SetParameters(drv)
+        fGetFreq.DriveStrength = drv.driveStrength
+        fGetFreq.InitialPhaseOffset_ns = clk.phaseOffsetns
+        channelNumber = indexNumber
+        SetChannelName()
+        If cbxEnabled.Checked Then
+            pbxCheck.Visible = True
+            lblError.Text = clk.error.ToString("f3")
+        End If
+    End Sub
+
     Public Sub SetInputFreq(ByVal chipType As Si5351.Si535xDef, ByVal xtalFreq As FrequencyPlanner.RationalFraction, ByVal VCXO As FrequencyPlanner.RationalFraction)
         ResetAnswers()
         fGetFreq.SetInputFrequencies(Me.channelNumber, chipType, xtalFreq, VCXO)

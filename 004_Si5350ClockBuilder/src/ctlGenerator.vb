@@ -23,7 +23,7 @@ Public Class ctlGenerator
         CtlChannel0.InitializeChannel(chipType, 0)
         CtlChannel1.InitializeChannel(chipType, 1)
         CtlChannel2.InitializeChannel(chipType, 2)
-        If chipType.opt = Si5351.ChipTypeOption.MSOP10 Then
+        If chipType.pkg = Si5351.Si535xDef.Package.MSOP10 Then
             CtlChannel3.Visible = False
             CtlChannel4.Visible = False
             CtlChannel5.Visible = False
@@ -62,7 +62,7 @@ Public Class ctlGenerator
             returnList.AddChannel(CtlChannel0.OutputClock)
             returnList.AddChannel(CtlChannel1.OutputClock)
             returnList.AddChannel(CtlChannel2.OutputClock)
-            If CtlInputConfig1.CurrChipType.opt <> Si5351.ChipTypeOption.MSOP10 Then
+            If CtlInputConfig1.CurrChipType.pkg <> Si5351.Si535xDef.Package.MSOP10 Then
                 returnList.AddChannel(CtlChannel3.OutputClock)
                 returnList.AddChannel(CtlChannel4.OutputClock)
                 returnList.AddChannel(CtlChannel5.OutputClock)
@@ -79,7 +79,7 @@ Public Class ctlGenerator
             returnList.AddChannel(CtlChannel0.OutputDriver)
             returnList.AddChannel(CtlChannel1.OutputDriver)
             returnList.AddChannel(CtlChannel2.OutputDriver)
-            If CtlInputConfig1.CurrChipType.opt <> Si5351.ChipTypeOption.MSOP10 Then
+            If CtlInputConfig1.CurrChipType.pkg <> Si5351.Si535xDef.Package.MSOP10 Then
                 returnList.AddChannel(CtlChannel3.OutputDriver)
                 returnList.AddChannel(CtlChannel4.OutputDriver)
                 returnList.AddChannel(CtlChannel5.OutputDriver)

@@ -142,13 +142,13 @@ Public Class ctlGeneratorPll
         ' Create the solver
         Dim findDividers As FrequencyPlanner.Si5350FindDividers
         ' The solver is given whether the crystal may be used (Not UseOnlyClkin), both input
-        ' frequencies, a fresh read of OutputClocks and whether the package is QFN. OutputClocks
+        ' frequencies, a fresh read of OutputClocks and whether the package is the 10-pin MSOP (the solver's use10MSOP). OutputClocks
         ' builds a new list on each read, so this is a separate list from the one checked above.
-        findDividers = New FrequencyPlanner.Si5350FindDividers(Not CtlInputConfig1.UseOnlyClkin, CtlInputConfig1.GetXtalFrequency, CtlInputConfig1.ClkinFrequency, OutputClocks, CtlInputConfig1.CurrChipType.pkg = Si5351.Si535xDef.Package.qfn)
+        findDividers = New FrequencyPlanner.Si5350FindDividers(Not CtlInputConfig1.UseOnlyClkin, CtlInputConfig1.GetXtalFrequency, CtlInputConfig1.ClkinFrequency, OutputClocks, CtlInputConfig1.CurrChipType.pkg = Si5351.Si535xDef.Package.MSOP10)
 
         ' With spread spectrum on, the solver always takes the PLL-choice path, whatever the input
         ' selection.
-        If CtlInputConfig1.SSCOption = Si5351.Si5351DUT.SpreadDirection.None Then
+        If CtlInputConfig1.SSCOption = Si5351.Si5351DUT.SpreadDirection.Off Then
 
             ' No Spread Spectrum
             If CtlInputConfig1.UseOnlyClkin Then
@@ -243,7 +243,7 @@ Public Class ctlGeneratorPll
             End If
 
             ' Add spread spectrum information
-            If Not CtlInputConfig1.SSCOption = Si5351.Si5351DUT.SpreadDirection.None Then
+            If Not CtlInputConfig1.SSCOption = Si5351.Si5351DUT.SpreadDirection.Off Then
                 findDividers.device.planA.sscDir = CtlInputConfig1.SSCOption
                 findDividers.device.planA.spreadAmount = CtlInputConfig1.SSCAmount
             End If

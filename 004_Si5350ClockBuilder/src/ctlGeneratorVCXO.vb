@@ -1,6 +1,4 @@
 Imports FrequencyPlanner
-Imports BradeFen_Timing_Control_Panel
-Imports Utility
 Partial Public Class ctlGeneratorVCXO
 
     ''' <summary>
@@ -127,7 +125,7 @@ Partial Public Class ctlGeneratorVCXO
 
         ' With spread spectrum on, the PLL-choice search always runs, whatever Kv is. The plain
         ' search is reached only with no spread and a Kv of zero.
-        If Me.CtlInputConfig1.SSCOption = Si5351.Si5351DUT.SpreadDirection.NoSpread Then
+        If Me.CtlInputConfig1.SSCOption = Si5351.Si5351DUT.SpreadDirection.Off Then
 
 
             If Kv = 0 Then
@@ -188,7 +186,7 @@ Partial Public Class ctlGeneratorVCXO
             End If
 
             ' Only planA carries the spread direction and amount, and only planB carries Kv.
-            If Me.CtlInputConfig1.SSCOption <> Si5351.Si5351DUT.SpreadDirection.NoSpread Then
+            If Me.CtlInputConfig1.SSCOption <> Si5351.Si5351DUT.SpreadDirection.Off Then
                 answers.device.planA.sscDir = Me.CtlInputConfig1.SSCOption
                 answers.device.planA.spreadAmount = Me.CtlInputConfig1.SSCAmount
             End If
@@ -246,7 +244,7 @@ Partial Public Class ctlGeneratorVCXO
 
         Dim sscEn As Boolean
         If freqPlan.planA IsNot Nothing Then
-            sscEn = freqPlan.planA.sscDir <> Si5351.Si5351DUT.SpreadDirection.NoSpread
+            sscEn = freqPlan.planA.sscDir <> Si5351.Si5351DUT.SpreadDirection.Off
         End If
 
 

@@ -1,6 +1,6 @@
 Imports Si5351
 
-Imports Si5350ClockBuilder.FrequencyPlanner.Si5350FindDividers
+Imports FrequencyPlanner.Si5350FindDividers
 
 Public Class ctlInputConfig
 
@@ -79,13 +79,13 @@ Public Class ctlInputConfig
         pXtalOnly.Visible = False
         pXtalClkin.Visible = False
         pVcxo.Visible = False
-        If chipType.mode = Si5350Mode.xtalOnly Then
+        If chipType.mode = Si5350Mode.Generator Then
             pXtalOnly.Visible = True
 
-        ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+        ElseIf chipType.mode = Si5350Mode.PLL Then
             pXtalClkin.Visible = True
 
-        ElseIf chipType.mode = Si5350Mode.vcxo Then
+        ElseIf chipType.mode = Si5350Mode.VCXO Then
             pVcxo.Visible = True
         End If
     End Sub
@@ -149,13 +149,13 @@ Public Class ctlInputConfig
         ' GetXtalFrequency reads this shared field, not the per-variant fields set below.
         Me.xtalFreq = xtalFreq
 
-        If chipType.mode = Si5350Mode.xtalOnly Then
+        If chipType.mode = Si5350Mode.Generator Then
             xtalFreqA = xtalFreq
             tbxXtalA.Text = PrintFreq(xtalFreq)
-        ElseIf chipType.mode = Si5350Mode.vcxo Then
+        ElseIf chipType.mode = Si5350Mode.VCXO Then
             xtalFreqB = xtalFreq
             tbxXtalB.Text = PrintFreq(xtalFreq)
-        ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+        ElseIf chipType.mode = Si5350Mode.PLL Then
             xtalFreqC = xtalFreq
             tbxXtalC.Text = PrintFreq(xtalFreq)
         End If
@@ -198,16 +198,16 @@ Public Class ctlInputConfig
 
 
     Public Function GetXtalFrequency() As FrequencyPlanner.RationalFraction
-        If chipType.mode = Si5350Mode.xtalOnly Then
+        If chipType.mode = Si5350Mode.Generator Then
             Return xtalFreq
-        ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+        ElseIf chipType.mode = Si5350Mode.PLL Then
             If UseOnlyClkin Then
                 ' A zero crystal frequency tells listeners the crystal is off and only CLKIN feeds
                 ' the chip.
                 Return New FrequencyPlanner.RationalFraction(0)
             End If
             Return xtalFreq
-        ElseIf chipType.mode = Si5350Mode.vcxo Then
+        ElseIf chipType.mode = Si5350Mode.VCXO Then
             Return xtalFreq
         End If
         Return xtalFreq
@@ -234,13 +234,13 @@ Public Class ctlInputConfig
         Return Kv
     End Function
     Public Function LoadCap() As Byte
-        If chipType.mode = Si5350Mode.xtalOnly Then
+        If chipType.mode = Si5350Mode.Generator Then
             ' Returns the list position, 0 to 3, for 0, 6, 8 or 10 pF. A mode that matches no
             ' branch returns the Byte default, 0.
             Return cbxCLA.SelectedIndex
-        ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+        ElseIf chipType.mode = Si5350Mode.PLL Then
             Return cbxCLC.SelectedIndex
-        ElseIf chipType.mode = Si5350Mode.vcxo Then
+        ElseIf chipType.mode = Si5350Mode.VCXO Then
             Return cbxCLB.SelectedIndex
         End If
     End Function
@@ -275,7 +275,7 @@ Public Class ctlInputConfig
         If config.planA IsNot Nothing Then
             freq = config.planA.fin.ConvertToDouble
 
-            If chipType.mode = Si5350Mode.xtalOnly Then
+            If chipType.mode = Si5350Mode.Generator Then
                 If config.planA.useCrystal Then
                     cbxCLA.SelectedIndex = config.planA.loadCap
                     ' Only 25, 26 and 27 MHz update the text box, with six decimals. Any other
@@ -291,7 +291,7 @@ Public Class ctlInputConfig
                     frmSSC.SetParameters(config.planA)
                 End If
 
-            ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+            ElseIf chipType.mode = Si5350Mode.PLL Then
                 If config.planA.useCrystal Then
                     ' Setting Checked raises CheckedChanged when the value changes. That enables
                     ' or disables gbxCrystal and raises CrystalInputEnabled.
@@ -318,9 +318,9 @@ Public Class ctlInputConfig
         ' override those from planA.
         If config.planB IsNot Nothing Then
             freq = config.planB.fin.ConvertToDouble
-            If chipType.mode = Si5350Mode.xtalOnly Then
+            If chipType.mode = Si5350Mode.Generator Then
 
-            ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+            ElseIf chipType.mode = Si5350Mode.PLL Then
                 If config.planB.useCrystal Then
                     cbxEnableXtal.Checked = True
                     cbxCLC.SelectedIndex = config.planB.loadCap
@@ -343,11 +343,11 @@ Public Class ctlInputConfig
 
     Public Sub SetSpreadParameters(ByVal config As FrequencyPlanner.Si5350Blocks)
         If config.planA IsNot Nothing Then
-            If chipType.mode = Si5350Mode.xtalOnly Then
+            If chipType.mode = Si5350Mode.Generator Then
                 If config.planA.useCrystal Then
                     frmSSC.SetParameters(config.planA)
                 End If
-            ElseIf chipType.mode = Si5350Mode.xtalClkin Then
+            ElseIf chipType.mode = Si5350Mode.PLL Then
                 If config.planA.useCrystal Then
                     frmSSC.SetParameters(config.planA)
                 End If
@@ -367,7 +367,7 @@ Public Class ctlInputConfig
         tbxSSCStateGen.Text = frmSSC.SSCStateString
         tbxSSCStatePLL.Text = frmSSC.SSCStateString
         tbxSSCStateVCXO.Text = frmSSC.SSCStateString
-        RaiseEvent SpreadSpectrumChanged(frmSSC.SpreadDirection <> Si5351.Si5351DUT.SpreadDirection.sscOff)
+        RaiseEvent SpreadSpectrumChanged(frmSSC.SpreadDirection <> Si5351.Si5351DUT.SpreadDirection.Off)
     End Sub
 
     Private Sub tbxSSCStateGen_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tbxSSCStatePLL.MouseDown, tbxSSCStateGen.MouseDown, tbxSSCStateVCXO.MouseDown

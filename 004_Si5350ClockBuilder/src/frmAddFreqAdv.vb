@@ -129,15 +129,10 @@ Public Class frmAddFreqAdv
         _clkinFreqHz = clkinFreq
         _channelNumber = channelNumber
 
-        If (chipType.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.PLL_B_XTAL_input +
-                         FrequencyPlanner.Si5350FindDividers.Si5350Mode.FB_OP_VCO_B +
-                         FrequencyPlanner.Si5350FindDividers.Si5350Mode.FB_MS_PLL_B) Or
-           (chipType.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.FB_OP_VCO_A +
-                         FrequencyPlanner.Si5350FindDividers.Si5350Mode.FB_MS_PLL_A) Then
+        If (chipType.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.VCXO) Or
+           (chipType.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.Generator) Then
             cbxFreqInputChoice.Items.Add("Enter clock multiplication ratio in relation to XTAL")
-        ElseIf (chipType.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.PLL_B_xA_input +
-                                FrequencyPlanner.Si5350FindDividers.Si5350Mode.FB_OP_VCO_B +
-                                FrequencyPlanner.Si5350FindDividers.Si5350Mode.FB_MS_PLL_xA) Then
+        ElseIf (chipType.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.PLL) Then
             cbxFreqInputChoice.Items.Add("Enter clock multiplication ratio in relation to CLKIN")
             ' The XTAL item becomes index 4 only here, and GetAnswer's final branch always
             ' multiplies by the XTAL frequency.

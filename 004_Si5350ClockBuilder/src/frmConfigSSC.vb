@@ -57,9 +57,9 @@ Public Class frmConfigSSC
 
     Public ReadOnly Property SSCStateString() As String
         Get
-            If SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Disabled Then
+            If SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Off Then
                 Return "Disabled"
-            ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Down Then
+            ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Up Then
                 Return "Down Spread -" & nudSpreadAmount.Value.ToString("f1") & "%"
             ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Center Then
                 Return "Center Spread ±" & nudSpreadAmount.Value.ToString("f1") & "%"
@@ -72,10 +72,10 @@ Public Class frmConfigSSC
         ' Every direction change resets the amount to 1%, which lies inside both the down and
         ' center ranges, so the ValueChanged check this triggers shows no message.
         nudSpreadAmount.Value = 1
-        If SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Disabled Then
+        If SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Off Then
             nudSpreadAmount.Enabled = False
             lblAmount.Text = "Percentage"
-        ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Down Then
+        ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Up Then
             nudSpreadAmount.Enabled = True
             lblAmount.Text = "Percentage (-0.1% to -2.5%)"
         ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Center Then
@@ -93,9 +93,9 @@ Public Class frmConfigSSC
     End Sub
 
     Private Function IsSpreadAmountValid() As Boolean
-        If SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Disabled Then
+        If SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Off Then
             Return True
-        ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Down Then
+        ElseIf SpreadDirection = Si5351.Si5351DUT.SpreadDirection.Up Then
             ' Both bounds are inclusive; the control itself allows up to 3.
             If CDbl(nudSpreadAmount.Value) > 2.5 Or CDbl(nudSpreadAmount.Value) < 0.1 Then
                 MsgBox("Please enter a down spread value between 0.1% and 2.5%.", MsgBoxStyle.Information, "ClockBuilder Desktop")

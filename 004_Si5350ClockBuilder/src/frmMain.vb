@@ -246,12 +246,12 @@ Public Class frmMain
                 Return False
             End If
         ElseIf _chipType.pkg = 2 Then
-            If _evbType <> FlexClockEVB.EVBType.SI5351MSOP10_EVB And _evbType <> FlexClockEVB.EVBType.SI5351A_CUSTOMER Then
+            If _evbType <> FlexClockEVB.EVBType.Si535x10MSOP And _evbType <> FlexClockEVB.EVBType.SI5351A_CUSTOMER Then
                 MsgBox("The connected EVB cannot run with the " + _chipType.partNumber + ". Please connect a different EVB or device.", MsgBoxStyle.Information, "ClockBuilder Desktop")
                 Return False
             End If
         ElseIf _chipType.pkg = 1 Then
-            If _evbType <> FlexClockEVB.EVBType.SI5351A_CUSTOMER And _evbType <> FlexClockEVB.EVBType.SI5351MSOP10_EVB Then
+            If _evbType <> FlexClockEVB.EVBType.SI5351A_CUSTOMER And _evbType <> FlexClockEVB.EVBType.Si535x10MSOP Then
                 MsgBox("The connected EVB cannot run with the " + _chipType.partNumber + ". Please connect a different EVB or device.", MsgBoxStyle.Information, "ClockBuilder Desktop")
                 Return False
             End If
@@ -600,11 +600,11 @@ Public Class frmMain
             Exit Sub
         End If
 
-        Dim custEvb As FlexClockEVB.Si5338CustEvb
+        Dim custEvb As FlexClockEVB.Si5351CustEvb
         Dim vdd As Double
-        Dim sigVDD As FlexClockEVB.Si5338CustEvb.MeasVoltSignal = 4
+        Dim sigVDD As FlexClockEVB.Si5351CustEvb.MeasVoltSignal = 4
 
-        custEvb = New FlexClockEVB.Si5338CustEvb()
+        custEvb = New FlexClockEVB.Si5351CustEvb()
 
         Try
             custEvb.Open(dut.SerialNumber, True)
@@ -816,9 +816,9 @@ Public Class frmMain
     End Sub
 
     Private Sub ReadPower()
-        Dim custEvb As FlexClockEVB.Si5338CustEvb
-        Dim sigAmps As FlexClockEVB.Si5338CustEvb.MeasCurrSignal = 4
-        Dim sigVDD As FlexClockEVB.Si5338CustEvb.MeasVoltSignal = 4
+        Dim custEvb As FlexClockEVB.Si5351CustEvb
+        Dim sigAmps As FlexClockEVB.Si5351CustEvb.MeasCurrSignal = 4
+        Dim sigVDD As FlexClockEVB.Si5351CustEvb.MeasVoltSignal = 4
 
         Dim Result As String = ""
 
@@ -830,7 +830,7 @@ Public Class frmMain
             Exit Sub
         End If
 
-        custEvb = New FlexClockEVB.Si5338CustEvb()
+        custEvb = New FlexClockEVB.Si5351CustEvb()
 
 
         Try
@@ -867,36 +867,36 @@ Public Class frmMain
     ''' Channels 0 to 3 map to VDDO A to D. Any other channel measures with the enumerations'
     ''' default zero values.
     ''' </summary>
-    Private Function MeasureVDDOs(channel As Byte, custEVB As FlexClockEVB.Si5338CustEvb) As String
+    Private Function MeasureVDDOs(channel As Byte, custEVB As FlexClockEVB.Si5351CustEvb) As String
         Dim r As String = ""
         Try
             Dim electric As String = ""
             Dim amp As String = ""
             Dim power As String = ""
 
-            Dim sigAmps As FlexClockEVB.Si5338CustEvb.MeasCurrSignal
-            Dim sigVolts As FlexClockEVB.Si5338CustEvb.MeasVoltSignal
+            Dim sigAmps As FlexClockEVB.Si5351CustEvb.MeasCurrSignal
+            Dim sigVolts As FlexClockEVB.Si5351CustEvb.MeasVoltSignal
             Dim Ampvalue As Double
             Dim vddVolts As Double
 
             ' Start with 0 and increment
             If channel = 0 Then
 
-                sigVolts = FlexClockEVB.Si5338CustEvb.MeasVoltSignal.VDD_OA
+                sigVolts = FlexClockEVB.Si5351CustEvb.MeasVoltSignal.VDDOA
 
-                sigAmps = FlexClockEVB.Si5338CustEvb.MeasCurrSignal.OA
+                sigAmps = FlexClockEVB.Si5351CustEvb.MeasCurrSignal.VDDOA
             ElseIf channel = 1 Then
 
-                sigVolts = FlexClockEVB.Si5338CustEvb.MeasVoltSignal.VDD_OB
-                sigAmps = FlexClockEVB.Si5338CustEvb.MeasCurrSignal.OB
+                sigVolts = FlexClockEVB.Si5351CustEvb.MeasVoltSignal.VDDOB
+                sigAmps = FlexClockEVB.Si5351CustEvb.MeasCurrSignal.VDDOB
             ElseIf channel = 2 Then
-                sigVolts = FlexClockEVB.Si5338CustEvb.MeasVoltSignal.VDD_OC
+                sigVolts = FlexClockEVB.Si5351CustEvb.MeasVoltSignal.VDDOC
 
-                sigAmps = FlexClockEVB.Si5338CustEvb.MeasCurrSignal.OC
+                sigAmps = FlexClockEVB.Si5351CustEvb.MeasCurrSignal.VDDOC
             ElseIf channel = 3 Then
-                sigVolts = FlexClockEVB.Si5338CustEvb.MeasVoltSignal.VDD_OD
+                sigVolts = FlexClockEVB.Si5351CustEvb.MeasVoltSignal.VDDOD
 
-                sigAmps = FlexClockEVB.Si5338CustEvb.MeasCurrSignal.OD
+                sigAmps = FlexClockEVB.Si5351CustEvb.MeasCurrSignal.VDDOD
             End If
 
             vddVolts = custEVB.MeasureVoltage(sigVolts)
@@ -1072,15 +1072,15 @@ Public Class frmMain
                 If _chipType.mode = 2 Then
                     ' The plan is rebuilt from dut's registers using the input frequencies set
                     ' just above, so those must be set first.
-                    si5350block = si5351Helper.ReadConfiguration(Si5350FindDividers.Si5350Mode.VCO_BASED, ctlGen.CtlInputConfig1.GetXtalFrequency(), ctlGen.CtlInputConfig1.ClkinFrequency)
+                    si5350block = si5351Helper.ReadConfiguration(Si5350FindDividers.Si5350Mode.Generator, ctlGen.CtlInputConfig1.GetXtalFrequency(), ctlGen.CtlInputConfig1.ClkinFrequency)
                     ctlGen.SetFrequencyPlan(si5350block)
                 ElseIf _chipType.mode = 0 Then
-                    si5350block = si5351Helper.ReadConfiguration(Si5350FindDividers.Si5350Mode.VXCO_BASED, ctlGenVCXO.CtlInputConfig1.GetXtalFrequency(), ctlGenVCXO.CtlInputConfig1.ClkinFrequency)
+                    si5350block = si5351Helper.ReadConfiguration(Si5350FindDividers.Si5350Mode.VCXO, ctlGenVCXO.CtlInputConfig1.GetXtalFrequency(), ctlGenVCXO.CtlInputConfig1.ClkinFrequency)
                     ' Kv is taken from the input configuration control, not from the register map.
                     si5350block.planB.Kv = ctlGenVCXO.CtlInputConfig1.GetKv
                     ctlGenVCXO.SetFrequencyPlan(si5350block)
                 ElseIf _chipType.mode = 1 Then
-                    si5350block = si5351Helper.ReadConfiguration(Si5350FindDividers.Si5350Mode.PLL_BASED, ctlGenPll.CtlInputConfig1.GetXtalFrequency(), ctlGenPll.CtlInputConfig1.ClkinFrequency)
+                    si5350block = si5351Helper.ReadConfiguration(Si5350FindDividers.Si5350Mode.PLL, ctlGenPll.CtlInputConfig1.GetXtalFrequency(), ctlGenPll.CtlInputConfig1.ClkinFrequency)
                     ctlGenPll.SetFrequencyPlan(si5350block)
                 End If
 

@@ -27,7 +27,7 @@ Public Class frmOpenDevice
         Try
             ' A Nothing result and any exception leave the same state: no list, no address,
             ' Connect disabled and Disconnect checked.
-            ids = GetConnectedUSBXpressControllers(ConnectedControllerStringOption.eSerialString)
+            ids = GetConnectedUSBXpressControllers(ConnectedControllerStringOption.SerialNumber)
 
             If ids Is Nothing Then
                 lblInfo.Text = "There are no EVBs available. " & vbCrLf & vbCrLf & "If you want to use an EVB with the program, check the connections and power supplies and ensure the driver is installed before running the Programmer."

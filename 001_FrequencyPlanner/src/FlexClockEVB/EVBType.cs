@@ -17,6 +17,9 @@ namespace FlexClockEVB
         Si535x24QSOP=8,
         Si535x20QFN=9,
         Timestick = 10,
+        SI5351A_CUSTOMER = 20,
+        SI5351B_EVB = 21,
+        SI5351C_CUSTOMER = 22,
 
 		Unknown=99
 	}

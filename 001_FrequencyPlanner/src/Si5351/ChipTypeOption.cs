@@ -6,7 +6,7 @@ namespace Si5351
     public enum ChipTypeOption
     {
         /// <summary>
-        /// The numbers run from 0 to 15 with no gaps. Si5351B and Si5351C have no MSOP entry.
+        /// The numbers run from 0 to 16 with no gaps. Si5351B and Si5351C have no MSOP entry.
         /// </summary>
         Si5351A_I2C_MSOP    = 0,
         Si5351A_I2C_QFN     = 1,
@@ -28,5 +28,6 @@ namespace Si5351
         Si5350C_PIN_QFN     = 13,
         Si5350C_PIN_MSOP    = 14,
         Si5350C_PIN_QSOP    = 15,
+        ADYO                = 16,
     };
 }

@@ -169,6 +169,13 @@ namespace Si5351
 					this.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.PLL;
 					this.letter = 'C';
 					break;
+				case ChipTypeOption.ADYO:
+					this.pkg = Package.QFN20;
+					this.useI2C = true;
+					this.partNumber = "Si5351A-ADYO-GM";
+					this.mode = FrequencyPlanner.Si5350FindDividers.Si5350Mode.Generator;
+					this.letter = 'A';
+					break;
 				// An option not listed above leaves every field at its default: pkg reads MSOP10,
 				// useI2C false, letter '\0' and partNumber null, so ToRegMapFileString then
 				// returns null.

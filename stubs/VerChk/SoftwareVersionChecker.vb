@@ -1,0 +1,50 @@
+' Stand-in for the outside update-check client VerChk.SoftwareVersionChecker. The real client asks
+' the maker's server, which can't be had here. This one reads the newest version from a setting
+' that points at this machine: the environment variable VERCHK_LATEST names a file path or a
+' loopback URL (http://127.0.0.1/... or http://localhost/...) whose content is the newest version,
+' e.g. "6.6". With no setting it finds no version. Only the members that 004 calls are here.
+Imports System.IO
+Imports System.Net
+
+Public Class SoftwareVersionChecker
+    Public Const SETTING As String = "VERCHK_LATEST"
+
+    Private ReadOnly _appName As String
+    Private ReadOnly _flag As Boolean
+    Private ReadOnly _currentVersion As String
+    Private _newVersion As String = ""
+
+    Public Sub New(appName As String, flag As Boolean, currentVersion As String)
+        _appName = appName
+        _flag = flag
+        _currentVersion = currentVersion
+    End Sub
+
+    ''' <summary>The newest version found by the last check, or "" when none was found.</summary>
+    Public ReadOnly Property NewVersionNumber As String
+        Get
+            Return _newVersion
+        End Get
+    End Property
+
+    ''' <summary>True when the newest version is above the current one.</summary>
+    Public Function CheckIfUpdateNeeded() As Boolean
+        _newVersion = ""
+        Dim source As String = Environment.GetEnvironmentVariable(SETTING)
+        If String.IsNullOrEmpty(source) Then Return False
+
+        Dim text As String
+        Dim uri As Uri = Nothing
+        If Uri.TryCreate(source, UriKind.Absolute, uri) AndAlso Not uri.IsFile Then
+            If Not uri.IsLoopback Then Throw New InvalidOperationException(SETTING & " must name this machine: " & source)
+            Using client As New WebClient()
+                text = client.DownloadString(uri)
+            End Using
+        Else
+            text = File.ReadAllText(source)
+        End If
+
+        _newVersion = text.Trim()
+        Return New Version(_newVersion) > New Version(_currentVersion)
+    End Function
+End Class
