@@ -238,14 +238,14 @@ Public Class frmMain
             Return False
         End Try
 
-        ' Package 0 accepts the SI5351B or SI5351C customer boards. Packages 1 and 2 accept the
-        ' MSOP10 or SI5351A customer boards. Any other package value is accepted with any board.
-        If _chipType.pkg = 0 Then
+        ' B and C parts need the SI5351B or SI5351C boards; A parts, in any package, the MSOP10 or
+        ' SI5351A customer boards.
+        If _chipType.letter <> "A"c Then
             If _evbType <> FlexClockEVB.EVBType.SI5351B_EVB And _evbType <> FlexClockEVB.EVBType.SI5351C_CUSTOMER Then
                 MsgBox("The connected EVB cannot run with the " + _chipType.partNumber + ". Please connect a different EVB or device.", MsgBoxStyle.Information, "ClockBuilder Desktop")
                 Return False
             End If
-        ElseIf _chipType.pkg = 2 Then
+        ElseIf _chipType.pkg = 2 Or _chipType.pkg = 0 Then
             If _evbType <> FlexClockEVB.EVBType.Si535x10MSOP And _evbType <> FlexClockEVB.EVBType.SI5351A_CUSTOMER Then
                 MsgBox("The connected EVB cannot run with the " + _chipType.partNumber + ". Please connect a different EVB or device.", MsgBoxStyle.Information, "ClockBuilder Desktop")
                 Return False
