@@ -33,7 +33,7 @@ Public Class frmOpenDevice2
             cbxPart.Items.Add(New Si5351.Si535xDef(opt).partNumber)
         Next
         cbxPart.SelectedIndex = 0
-        lblVersion.SetBounds(24, 376, 200, 56)
+        lblVersion.SetBounds(24, 376, 288, 56)
         Me.Controls.AddRange(New Control() {lblPart, cbxPart, lblVersion})
         Vercheck = False
     End Sub
