@@ -49,7 +49,7 @@ Public Class EVBControl
 
       ' Both of these types drive an Si5338CustEvb, and only Si5338_Connector drives an
       ' Si5338FieldEVB. Every other method checks the type the same way.
-      If evbType = EVBType.Si5338_Field Or evbType = EVBType.Si533x_CustomerEVB_Rev1 Then
+      If evbType = EVBType.Field Or evbType = EVBType.Customer Then
         _custEVB = New Si5338CustEvb
         _custEVB.Open(sn, True)
         Me.SetVDD(3.3)
@@ -72,8 +72,8 @@ Public Class EVBControl
   Private Sub DisableVDD0n(ByVal channel As Byte)
     Try
       ' On non-customer boards this does nothing and raises no error.
-      If _connected AndAlso (_evbType = EVBType.Si5338_Field Or _evbType = EVBType.Si533x_CustomerEVB_Rev1) Then
-        _custEVB.SetSupply(channel, _coreVDD)
+      If _connected AndAlso (_evbType = EVBType.Field Or _evbType = EVBType.Customer) Then
+        _custEVB.SetSupply(CType(channel, Si5338CustEvb.PowerSupply), _coreVDD)
         _custEVB.EnableSupply(channel, True)
       End If
     Catch ex As Exception
@@ -84,8 +84,8 @@ Public Class EVBControl
   ' enable and set the supplies on the Customer EVB and Field programmer Shield
   Private Sub SetVDDOnSupply(ByVal channel As Byte, ByVal voltage As Double)
     Try
-      If _connected AndAlso (_evbType = EVBType.Si5338_Field Or _evbType = EVBType.Si533x_CustomerEVB_Rev1) Then
-        _custEVB.SetSupply(channel, voltage)
+      If _connected AndAlso (_evbType = EVBType.Field Or _evbType = EVBType.Customer) Then
+        _custEVB.SetSupply(CType(channel, Si5338CustEvb.PowerSupply), voltage)
         _custEVB.EnableSupply(channel, True)
       End If
     Catch ex As Exception
@@ -102,9 +102,9 @@ Public Class EVBControl
     Try
       If _connected Then
 
-        If _evbType = EVBType.Si5338_Field Or _evbType = EVBType.Si533x_CustomerEVB_Rev1 Then
-          voltage = _custEVB.MeasureVoltage(Si5338CustEvb.MeasVoltSignal.ADC4_VDD_3P3_VOLTAGE)
-          current = _custEVB.MeasureCurrent(Si5338CustEvb.MeasCurrSignal.ADC5_VDD_3P3_CURRENT)
+        If _evbType = EVBType.Field Or _evbType = EVBType.Customer Then
+          voltage = _custEVB.MeasureVoltage(Si5338CustEvb.MeasVoltSignal.VDD)
+          current = _custEVB.MeasureCurrent(Si5338CustEvb.MeasCurrSignal.VDD)
           Return "Voltage = " & voltage.ToString("f2") & " V" & vbCrLf & "Current = " & current.ToString("f0") & " mA" & vbCrLf & "  Power = " & (voltage * current).ToString("f0") & " mW" & vbCrLf
         Else
           Return ""
@@ -149,21 +149,21 @@ Public Class EVBControl
     Dim voltSignal As Si5338CustEvb.MeasVoltSignal
 
     Try
-      If _connected AndAlso (_evbType = EVBType.Si5338_Field Or _evbType = EVBType.Si533x_CustomerEVB_Rev1) Then
+      If _connected AndAlso (_evbType = EVBType.Field Or _evbType = EVBType.Customer) Then
 
         ' Only channels 0 to 3 select signals here. The ADC numbers do not follow channel order.
         If channel = 0 Then
-          voltSignal = Si5338CustEvb.MeasVoltSignal.ADC10_MC0_VOLTAGE
-          currSignal = Si5338CustEvb.MeasCurrSignal.ADC8_MC0_CURRENT
+          voltSignal = Si5338CustEvb.MeasVoltSignal.VDDO0
+          currSignal = Si5338CustEvb.MeasCurrSignal.VDDO0
         ElseIf channel = 1 Then
-          voltSignal = Si5338CustEvb.MeasVoltSignal.ADC11_MC1_VOLTAGE
-          currSignal = Si5338CustEvb.MeasCurrSignal.ADC9_MC1_CURRENT
+          voltSignal = Si5338CustEvb.MeasVoltSignal.VDDO1
+          currSignal = Si5338CustEvb.MeasCurrSignal.VDDO1
         ElseIf channel = 2 Then
-          voltSignal = Si5338CustEvb.MeasVoltSignal.ADC6_MC2_VOLTAGE
-          currSignal = Si5338CustEvb.MeasCurrSignal.ADC0_MC2_CURRENT
+          voltSignal = Si5338CustEvb.MeasVoltSignal.VDDO2
+          currSignal = Si5338CustEvb.MeasCurrSignal.VDDO2
         ElseIf channel = 3 Then
-          voltSignal = Si5338CustEvb.MeasVoltSignal.ADC7_MC3_VOLTAGE
-          currSignal = Si5338CustEvb.MeasCurrSignal.ADC1_MC3_CURRENT
+          voltSignal = Si5338CustEvb.MeasVoltSignal.VDDO3
+          currSignal = Si5338CustEvb.MeasCurrSignal.VDDO3
         End If
 
         dblVoltage = _custEVB.MeasureVoltage(voltSignal)
@@ -233,7 +233,7 @@ Public Class EVBControl
       If _connected Then
         ' The voltage is stored only while connected. ReapplyVDD and DisableVDD0n reuse it.
         _coreVDD = voltage
-        If _evbType = EVBType.Si5338_Field Or _evbType = EVBType.Si533x_CustomerEVB_Rev1 Then
+        If _evbType = EVBType.Field Or _evbType = EVBType.Customer Then
           _custEVB.EnableSupply(Si5338CustEvb.PowerSupply.VDD, True)
           _custEVB.SetSupply(Si5338CustEvb.PowerSupply.VDD, _coreVDD)
         ElseIf _evbType = EVBType.Si5338_Connector Then

@@ -516,11 +516,11 @@ Public Class RegProgMain
                 Dim evbtype As EVBType = Identifier.QueryEVBType(MCU_ID)
                 _evb.Open(evbtype, MCU_ID)
                 ' After a successful open, the menu shows 3.3 V, and power control is offered only
-                ' for FS1010, FS2020 and FS3030 boards.
+                ' for the boards whose supply EVBControl drives.
                 mnu3V3.Checked = True
-                mnuPower.Enabled = (evbtype = EVBType.FS1010) Or _
-                                   (evbtype = EVBType.FS2020) Or _
-                                   (evbtype = EVBType.FS3030)
+                mnuPower.Enabled = (evbtype = EVBType.Customer) Or _
+                                   (evbtype = EVBType.Field) Or _
+                                   (evbtype = EVBType.Si5338_Connector)
 
                 WriteStatusMessage("EVB selected and I2C configured")
 

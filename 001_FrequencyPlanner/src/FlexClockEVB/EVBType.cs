@@ -17,6 +17,7 @@ namespace FlexClockEVB
         Si535x24QSOP=8,
         Si535x20QFN=9,
         Timestick = 10,
+        Si5338_Connector = 11,
 
 		Unknown=99
 	}
