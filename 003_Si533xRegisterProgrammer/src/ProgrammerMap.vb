@@ -127,6 +127,8 @@ Public Class ProgrammerMap
                 table.Rows(i)(STAT_COL_NAME) = "Address value overflow"
             Catch icE as System.InvalidCastException
                 table.Rows(i)(STAT_COL_NAME) = "Invalid address"
+            Catch aroE As System.ArgumentOutOfRangeException
+                table.Rows(i)(STAT_COL_NAME) = "Invalid data format"
             End Try
         Next
 

@@ -185,13 +185,15 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J5_BatchRead()
+    Public Sub J5_BatchRead_SkipsAnAddressOutOfRange()
         SetReg(40, &H7E)
         Start()
+        Table().Rows.Add("600", "0")
         Table().Rows.Add("40", "0")
         Run(_form, "btnRead_Click")
-        Assert.Equal("7E", Table().Rows(0)("read value"))
-        Assert.Equal("Success", Table().Rows(0)("status"))
+        Assert.Equal("Invalid data format", Table().Rows(0)("status"))
+        Assert.Equal("7E", Table().Rows(1)("read value"))
+        Assert.Equal("Success", Table().Rows(1)("status"))
         Assert.EndsWith("Read complete", Status())
     End Sub
 
