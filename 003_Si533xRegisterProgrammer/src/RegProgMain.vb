@@ -247,6 +247,7 @@ Public Class RegProgMain
                 MakeMsgBox("Error writing to the device. " + vbCrLf + ex.Message)
             Finally
                 EnableControls(True)
+                dgMap.Refresh()
             End Try
         Else
             AlertInvalidUSBIdentifier()
@@ -281,6 +282,7 @@ Public Class RegProgMain
 
             Finally
                 EnableControls(True)
+                dgMap.Refresh()
             End Try
 
 
@@ -314,6 +316,7 @@ Public Class RegProgMain
                 WriteStatusMessage("Error writing/reading from the device")
             Finally
                 EnableControls(True)
+                dgMap.Refresh()
             End Try
 
         Else
