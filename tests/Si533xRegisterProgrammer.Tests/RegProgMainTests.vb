@@ -24,13 +24,13 @@ Public Class RegProgMainTests
 
     Shared Sub New()
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_SERIALS", SN)
-        Environment.SetEnvironmentVariable("SIUSBXP_SIM_EVBTYPE", CInt(EVBType.Customer).ToString())
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_FW", "1.23")
         ' the help file is looked up in the current directory at load
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
     End Sub
 
     Public Sub New()
+        Environment.SetEnvironmentVariable("SIUSBXP_SIM_EVBTYPE", CInt(EVBType.Customer).ToString())
         AddHandler _timer.Tick, AddressOf Answer
         _timer.Start()
     End Sub
@@ -139,6 +139,17 @@ Public Class RegProgMainTests
         Assert.True(Ctl(_form, "mnuPower").Enabled AndAlso Ctl(_form, "mnu3V3").Checked)
         Assert.Equal(3.3, Evb().MeasureVoltage(Si5338CustEvb.MeasVoltSignal.VDD), 1)
         Assert.EndsWith("EVB selected and I2C configured", Status())
+    End Sub
+
+    <Theory>
+    <InlineData(EVBType.Field, True)>
+    <InlineData(EVBType.Si5338_Connector, True)>
+    <InlineData(EVBType.Performance, False)>
+    Public Sub J1_PowerMenu_OnlyForBoardsWhoseSupplyIsDriven(type As EVBType, enabled As Boolean)
+        Environment.SetEnvironmentVariable("SIUSBXP_SIM_EVBTYPE", CInt(type).ToString())
+        Start()
+        Assert.EndsWith("EVB selected and I2C configured", Status())
+        Assert.Equal(enabled, Ctl(_form, "mnuPower").Enabled)
     End Sub
 
     <Fact>
