@@ -151,7 +151,7 @@ Public Class EVBControl
     Try
       If _connected AndAlso (_evbType = EVBType.Field Or _evbType = EVBType.Customer) Then
 
-        ' Only channels 0 to 3 select signals here. The ADC numbers do not follow channel order.
+        ' Only channels 0 to 3 select signals here.
         If channel = 0 Then
           voltSignal = Si5338CustEvb.MeasVoltSignal.VDDO0
           currSignal = Si5338CustEvb.MeasCurrSignal.VDDO0

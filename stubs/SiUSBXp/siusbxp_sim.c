@@ -32,6 +32,8 @@
  *   SIUSBXP_SIM_LOAD_MA  load current per supply VDDO0..3,VDD in mA (default 0,0,0,0,20)
  *   SIUSBXP_SIM_PRELOAD  comma list of hexaddr7:file, register files in the "addr,XXh" map format
  *                        (# comments; addresses 256-511 go to page 1), loaded into every board
+ *   SIUSBXP_SIM_READONLY comma list of decimal DUT register addresses (0-255, page 0) that keep
+ *                        their value on a write, as a chip's read-only registers do (default none)
  *   SIUSBXP_SIM_LOG      file that gets one line per OPEN/CLOSE/FLUSH/W/R (default none)
  */
 #include <ctype.h>
@@ -65,7 +67,7 @@ static struct board B[MAXB];
 static int nb = -1;               /* boards; -1 = settings not read yet */
 static struct { uint32_t h; int b, qn; uint8_t q[512]; } H[MAXH];   /* h 0 = free slot */
 static uint32_t next_h = 0x100;
-static uint8_t fw_major, fw_minor, ack[128];
+static uint8_t fw_major, fw_minor, ack[128], ro[256];
 static int rd_timeout = 5000, wr_timeout = 5000;
 static char sig[8192], logpath[512];
 static pthread_mutex_t mu = PTHREAD_MUTEX_INITIALIZER;
@@ -138,9 +140,9 @@ static void preload(struct board *b, const char *list)
 static void settings(void)
 {
     static const char *names[] = { "SIUSBXP_SIM_BOARDS", "SIUSBXP_SIM_SERIALS", "SIUSBXP_SIM_EVBTYPE",
-        "SIUSBXP_SIM_FW", "SIUSBXP_SIM_I2C", "SIUSBXP_SIM_VDD", "SIUSBXP_SIM_LOAD_MA", "SIUSBXP_SIM_PRELOAD" };
+        "SIUSBXP_SIM_FW", "SIUSBXP_SIM_I2C", "SIUSBXP_SIM_VDD", "SIUSBXP_SIM_LOAD_MA", "SIUSBXP_SIM_PRELOAD", "SIUSBXP_SIM_READONLY" };
     char s[sizeof sig] = "", t[64];
-    for (int i = 0; i < 8; i++)
+    for (int i = 0; i < 9; i++)
         snprintf(s + strlen(s), sizeof s - strlen(s), "%s=%s;", names[i], env(names[i], ""));
     snprintf(logpath, sizeof logpath, "%s", env("SIUSBXP_SIM_LOG", ""));
     if (nb >= 0 && !strcmp(s, sig)) return;
@@ -157,6 +159,9 @@ static void settings(void)
     const char *i2c = env("SIUSBXP_SIM_I2C", "");
     memset(ack, *i2c ? 0 : 1, sizeof ack);
     for (int i = 0; *i2c && item(i2c, i, t, sizeof t); i++) ack[strtol(t, NULL, 16) & 127] = 1;
+    const char *rdonly = env("SIUSBXP_SIM_READONLY", "");
+    memset(ro, 0, sizeof ro);
+    for (int i = 0; *rdonly && item(rdonly, i, t, sizeof t); i++) ro[atoi(t) & 255] = 1;
     double vdd = atof(env("SIUSBXP_SIM_VDD", "3.3"));
     int r2 = (int)((vdd / 0.803 - 1.045) * 62 / 0.9436 + 0.5);
 
@@ -235,7 +240,10 @@ static int mcu(struct board *b, const uint8_t *p, int n, uint8_t *r)
         if (!ack[s]) { r[0] = 2; return p[2] == 0x20 ? 1 : 2; }   /* no acknowledge */
         switch (p[2]) {
         case 0x00: b->ptr[s] = p[3]; r[1] = p[3]; return 2;
-        case 0x40: *R(b, s, b->ptr[s], PAGE(b, s)) = p[3]; r[1] = p[3]; return 2;
+        case 0x40:
+            if (!ro[b->ptr[s]] || PAGE(b, s)) *R(b, s, b->ptr[s], PAGE(b, s)) = p[3];
+            r[1] = p[3];
+            return 2;
         case 0xC0: r[1] = *R(b, s, b->ptr[s], PAGE(b, s)); return 2;
         default:
             for (i = 0; i < p[3] && 4 + i < n; i++) *R(b, s, b->ptr[s] + i, PAGE(b, s)) = p[4 + i];

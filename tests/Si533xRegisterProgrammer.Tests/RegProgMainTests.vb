@@ -210,12 +210,21 @@ Public Class RegProgMainTests
 
     <Fact>
     Public Sub J6_BatchWriteAndVerify()
-        Start()
-        Table().Rows.Add("50", "12")
-        Run(_form, "btnWV_Click")
-        Assert.Equal(&H12, Reg(50))
-        Assert.Equal("12", Table().Rows(0)("read value"))
-        Assert.Equal("Success", Table().Rows(0)("status"))
+        ' register 0 of the simulated chip is read-only, as a status register is
+        Environment.SetEnvironmentVariable("SIUSBXP_SIM_READONLY", "0")
+        Try
+            Start()
+            Table().Rows.Add("50", "12")
+            Table().Rows.Add("0", "34")
+            Run(_form, "btnWV_Click")
+            Assert.Equal(&H12, Reg(50))
+            Assert.Equal("12", Table().Rows(0)("read value"))
+            Assert.Equal("Success", Table().Rows(0)("status"))
+            Assert.Equal("0", Table().Rows(1)("read value"))
+            Assert.Equal("Invalid", Table().Rows(1)("status"))
+        Finally
+            Environment.SetEnvironmentVariable("SIUSBXP_SIM_READONLY", Nothing)
+        End Try
     End Sub
 
     <Fact>
