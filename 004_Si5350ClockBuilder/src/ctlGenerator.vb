@@ -233,7 +233,8 @@ Public Class ctlGenerator
     Public Sub SetFrequencyPlan(ByVal freqPlan As FrequencyPlanner.Si5350Blocks)
         Dim isSpreadEnabled As Boolean
 
-        CtlInputConfig1.SetSpreadParameters(freqPlan)
+        Me.freqPlan = freqPlan
+        CtlInputConfig1.SetInputParameters(freqPlan)
 
         If Not IsNothing(freqPlan.planA) Then
             isSpreadEnabled = Not freqPlan.planA.sscDir = 0

@@ -314,7 +314,8 @@ Public Class ctlGeneratorPll
     ''' </summary>
     Public Sub SetFrequencyPlan(ByVal freqPlan As FrequencyPlanner.Si5350Blocks)
 
-        CtlInputConfig1.SetSpreadParameters(freqPlan)
+        Me.freqPlan = freqPlan
+        CtlInputConfig1.SetInputParameters(freqPlan)
 
         fViewPllParams.SetDetails(freqPlan)
 

@@ -242,7 +242,8 @@ Partial Public Class ctlGeneratorVCXO
     Public Sub SetFrequencyPlan(freqPlan As FrequencyPlanner.Si5350Blocks)
 
         ' Set input page parameters
-        Me.CtlInputConfig1.SetSpreadParameters(freqPlan)
+        Me.freqPlan = freqPlan
+        Me.CtlInputConfig1.SetInputParameters(freqPlan)
 
         Dim sscEn As Boolean
         If freqPlan.planA IsNot Nothing Then

@@ -35,8 +35,8 @@ Public Class frmConfigSSC
 
             If plan IsNot Nothing Then
                 'Set the SSC parameters:
-                nudSpreadAmount.Value = CDec(plan.spreadAmount / 100)
                 cbxDirection.SelectedIndex = CInt(plan.sscDir)
+                nudSpreadAmount.Value = CDec(plan.spreadAmount * 100)
             End If
 
         End With

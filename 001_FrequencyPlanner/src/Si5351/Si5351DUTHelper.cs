@@ -132,8 +132,8 @@ namespace Si5351
 
                 SetOutputClock(config.planB.profile, config.planB.clocks);
 
-                // The VCXO is set from plan B only in Generator mode.
-                if (deviceType.mode == Si5350FindDividers.Si5350Mode.Generator)
+                // The VCXO is set from plan B in Generator and VCXO mode.
+                if (deviceType.mode != Si5350FindDividers.Si5350Mode.PLL)
                     dut.SetVCXO(config.planB.Kv, 3.3, config.planB.fbDivider , false);
             }
 
@@ -256,7 +256,7 @@ namespace Si5351
             // fdiv_ratio is one field shared by both PLLs. In PLL mode plan B is written after
             // plan A, so when both plans are present plan B's value is the one kept. For example,
             // plan A on CLKIN with fdiv 2 and plan B on the crystal leaves fdiv_ratio at 0.
-            if(mode == Si5350FindDividers.Si5350Mode.Generator)
+            if(mode != Si5350FindDividers.Si5350Mode.PLL)
             {
                 dut.WriteSetting(BitField51.fdiv_ratio, 0); // sets the FDIV value
                 dut.WriteSetting(BitField51.plla_xoselb, 0); // XTAL select for PLLA
@@ -568,7 +568,7 @@ namespace Si5351
             
             flow.drivers = GetOutputDriver();
 
-            if (mode == Si5350FindDividers.Si5350Mode.Generator)
+            if (mode != Si5350FindDividers.Si5350Mode.PLL)
             {
                 flow.planA = GetPLL(Si5350FreqPlan.PllProfile.PLLA, xtal);//reads PLL a
                 flow.planB = GetPLL(Si5350FreqPlan.PllProfile.PLLB, xtal);//reads PLL b
@@ -578,8 +578,7 @@ namespace Si5351
             {
                 
                 // In PLL mode each PLL's input follows its own xoselb: 1 means CLKIN and 0 means
-                // the crystal. Generator mode always uses the crystal for both. With any other
-                // mode both plans stay null.
+                // the crystal. Generator and VCXO mode always use the crystal for both.
                 if (dut.ReadSettingDecimalFormat(BitField51.plla_xoselb) == 1 && dut.ReadSettingDecimalFormat(BitField51.pllb_xoselb) == 1)
                 {
                     flow.planA = GetPLL(Si5350FreqPlan.PllProfile.PLLA, clkin);//reads PLL a
@@ -723,7 +722,7 @@ namespace Si5351
             {
                 fvcoB = config.planB.fvco;
 
-                if (deviceType.mode == Si5350FindDividers.Si5350Mode.Generator)
+                if (deviceType.mode != Si5350FindDividers.Si5350Mode.PLL)
                     dut.SetVCXO(config.planB.Kv, 3.3, config.planB.fbDivider, false);
             }
             SetPhaseOffset(clocks, fvcoA, fvcoB);
@@ -749,7 +748,7 @@ namespace Si5351
 
             flow.drivers = GetOutputDriver();
 
-            if (mode == Si5350FindDividers.Si5350Mode.Generator)
+            if (mode != Si5350FindDividers.Si5350Mode.PLL)
             {
                 flow.planA = GetPLL(Si5350FreqPlan.PllProfile.PLLA, xtal);//reads PLL a
                 flow.planB = GetPLL(Si5350FreqPlan.PllProfile.PLLB, xtal);//reads PLL b
