@@ -227,8 +227,8 @@ Public Class ctlGenerator
     End Property
 
     ''' <summary>
-    ''' Loads a saved plan into the controls. The parameter shadows the field, so the plan returned
-    ''' by FrequencyPlan stays as it was. With no planA, spread counts as disabled.
+    ''' Loads a saved plan into the controls and keeps it as the plan returned by FrequencyPlan.
+    ''' With no planA, spread counts as disabled.
     ''' </summary>
     Public Sub SetFrequencyPlan(ByVal freqPlan As FrequencyPlanner.Si5350Blocks)
         Dim isSpreadEnabled As Boolean

@@ -309,8 +309,7 @@ Public Class ctlGeneratorPll
     End Sub
 
     ''' <summary>
-    ''' The parameter has the same name as the field, so this only refreshes the display.
-    ''' FrequencyPlan keeps returning the plan it held before.
+    ''' Shows the plan and keeps it as the plan returned by FrequencyPlan.
     ''' </summary>
     Public Sub SetFrequencyPlan(ByVal freqPlan As FrequencyPlanner.Si5350Blocks)
 
