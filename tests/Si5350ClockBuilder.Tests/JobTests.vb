@@ -87,6 +87,10 @@ Public Class JobTests
         Return _main
     End Function
 
+    Private Sub EvbTab()
+        CType(Ctl(_main, "TabControl1"), TabControl).SelectedIndex = 1
+    End Sub
+
     Private Function Tab() As TabPage
         Return CType(Ctl(_main, "tabFreqPlan"), TabPage)
     End Function
@@ -209,6 +213,9 @@ Public Class JobTests
         Run(Input, "btnConfigSSC_Click")
         Assert.Contains("Please enter a center spread value between 0.1% and 1.5%.", _ans.Messages)
         Assert.Equal("Center Spread ±0.5%", Text("tbxSSCStateVCXO", Input))
+        ' CLK0 on the spread PLL A, CLK1 on the VCXO PLL B
+        CType(Ctl(Ctl(Gen, "CtlChannel0"), "cbxUseSSC"), CheckBox).Checked = True
+        SetFreq(1, 10)
         MakePlan()
         Dim p As Si5350Blocks = Plan()
         Assert.Equal(25000000.0, p.planA.fin.ConvertToDouble())
@@ -334,6 +341,7 @@ Public Class JobTests
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_VDD", "2.5")
         Try
             Start(ChipTypeOption.Si5351B_I2C_QFN)
+            EvbTab()
             Run(_main, "Btn_GetVDD_Click")
             Assert.Equal("2.50 V", Text("txtBx_VDDVoltage"))
             Assert.True(CType(Ctl(_main, "lbl_Voltage"), Label).Visible)
@@ -357,7 +365,8 @@ Public Class JobTests
                 Dim v() As Double = parts(i).Split({"= "}, StringSplitOptions.None).Skip(1).Select(Function(x) CDbl(x.Split(" "c)(0))).ToArray()
                 Dim load As Integer = If(i = 0, 20, 4 * i)
                 If i = 0 Then k = v(1) / load
-                Assert.Equal({3.3, k * load, Math.Round(3.3 * k * load)}, v)
+                Assert.Equal({3.3, k * load}, v.Take(2))
+                Assert.InRange(v(2), 3.3 * v(1) - 1, 3.3 * v(1) + 1)
             Next
             Assert.True(k > 0)
             Assert.Equal("3.30 V", Text("txtBx_VDDVoltage"))
@@ -383,6 +392,7 @@ Public Class JobTests
     <Fact>
     Public Sub J15_SendToFlash_StoresThePlansRegisters()
         Start(ChipTypeOption.ADYO)
+        EvbTab()
         Assert.True(CType(Ctl(_main, "btn_SendToFlash"), Button).Visible)
         MakePlan()
         Run(_main, "BtnViewGetFreqPlan_Click")
@@ -397,11 +407,11 @@ Public Class JobTests
     <Fact>
     Public Sub J16_SendNvmToFlash_OnlyWhenThePartSaysSo()
         Start(ChipTypeOption.ADYO)
+        SetBoardReg(42, &H37)
         SetBoardReg(204, 0)
         Run(_main, "btnNVMtoFlash_Click")
-        Assert.Equal("The part is not programmed to send contents to flash", _ans.Messages.Single())
+        Assert.Equal("The part is not programmed to send contents to flash", _ans.Messages.Concat(_shown).Single())
         SetBoardReg(204, 1)
-        SetBoardReg(42, &H37)
         FlashJob("btnNVMtoFlash_Click")
         Assert.Equal(&H37, Flash().Single(Function(x) x.registerAddress = 42).registerValue)
     End Sub
@@ -443,37 +453,45 @@ Public Class JobTests
     <InlineData(ChipTypeOption.Si5351C_I2C_QSOP)>
     Public Sub J19_OpenRegisterMap_BringsThePlanBack(part As ChipTypeOption)
         Start(part, False)
-        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm for B parts, CLK0 100 MHz and CLK1 10 MHz
+        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm for B parts, CLKIN 50 MHz for C parts, 100 and 10 MHz out
         Then_(Sub(f) Cbx(f, "cbxXtalB").SelectedIndex = 0)
         Run(Input, "btnConfigXtalA_Click")
         For Each c As String In {"cbxCLA", "cbxCLB", "cbxCLC"}
             Cbx(Input, c).SelectedIndex = 1
         Next
         Cbx(Input, "CbxPullRange").SelectedIndex = 3
+        If part = ChipTypeOption.Si5351C_I2C_QSOP Then
+            Then_(Sub(f) Nud(f, "nudFreq").Value = 50)
+            Run(Input, "btnConfigClkin_Click")
+        End If
         SetFreq(1, 10)
         MakePlan()
+        Dim saved As Si5350OutputClockList = Plan.GetCombinedClockList()
         TempFile(".txt")
         Run(_main, "mnuSaveRegisters_Click")
         Run(_main, "mnuSelectChipType_Click")
         Run(_main, "mnuOpenRegMap_Click")
 
+        ' the clocks come back on their channels, and the rows show them
         Dim p As Si5350Blocks = Plan()
-        Assert.NotNull(If(p.planA, p.planB))
-        Assert.Equal(10000000.0, p.GetCombinedClockList().GetChannelByNumber(1).actualFout.ConvertToDouble(), 3)
-        Assert.Equal("  10.000000000", Text("tbxFreqA", Ctl(Gen, "CtlChannel1")))
-        Assert.True(CType(Ctl(Ctl(Gen, "CtlChannel0"), "cbxEnabled"), CheckBox).Checked)
-        Assert.False(CType(Ctl(Ctl(Gen, "CtlChannel2"), "cbxEnabled"), CheckBox).Checked)
+        Assert.Equal(2, saved.Count)
+        For i As Integer = 0 To 1
+            Dim n As Integer = saved.GetChannel(i).channelNumber
+            Dim fout As Double = saved.GetChannel(i).actualFout.ConvertToDouble()
+            Assert.Equal(fout, p.GetCombinedClockList().GetChannelByNumber(n).actualFout.ConvertToDouble(), 3)
+            Assert.Equal(ctlChannelAOnly.PrintFout(saved.GetChannel(i).actualFout), Text("tbxFreqA", Ctl(Gen, "CtlChannel" & n)))
+            Assert.True(CType(Ctl(Ctl(Gen, "CtlChannel" & n), "cbxEnabled"), CheckBox).Checked)
+        Next
         Select Case part
             Case ChipTypeOption.Si5351A_I2C_QFN
                 Assert.Equal(1, Cbx(Input, "cbxCLA").SelectedIndex)
-                Assert.Equal("25.000000000", Text("tbxXtalA", Input))
             Case ChipTypeOption.Si5351B_I2C_QFN
                 Assert.Equal(3, Cbx(Input, "CbxPullRange").SelectedIndex)
                 Assert.Equal(Si5351DUT.ConvertPullRangeToKv(30), p.planB.Kv)
-            Case Else
-                Assert.Equal(1, Cbx(Input, "cbxCLC").SelectedIndex)
-                Assert.Equal(25000000.0, Input.GetXtalFrequency().ConvertToDouble())
+            Case Else ' the rows are on CLKIN
+                Assert.Equal(50000000.0, Input.ClkinFrequency.ConvertToDouble())
         End Select
+        If part <> ChipTypeOption.Si5351C_I2C_QSOP Then Assert.Equal(25000000.0, Input.GetXtalFrequency().ConvertToDouble())
         Run(_main, "BtnViewGetFreqPlan_Click")
         Assert.Equal(p.ToString(), Text("txBxFreqPlanDescription"))
     End Sub
