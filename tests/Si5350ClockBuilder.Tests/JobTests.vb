@@ -448,12 +448,13 @@ Public Class JobTests
     End Sub
 
     <Theory>
-    <InlineData(ChipTypeOption.Si5351A_I2C_QFN)>
+    <InlineData(ChipTypeOption.Si5351A_I2C_MSOP)>
     <InlineData(ChipTypeOption.Si5351B_I2C_QFN)>
     <InlineData(ChipTypeOption.Si5351C_I2C_QSOP)>
     Public Sub J19_OpenRegisterMap_BringsThePlanBack(part As ChipTypeOption)
         Start(part, False)
-        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm for B parts, CLKIN 50 MHz for C parts, 100 and 10 MHz out
+        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm (B), CLKIN 50 MHz (C), 1.5 % down spread (A),
+        ' 100 and 10 MHz out
         Then_(Sub(f) Cbx(f, "cbxXtalB").SelectedIndex = 0)
         Run(Input, "btnConfigXtalA_Click")
         For Each c As String In {"cbxCLA", "cbxCLB", "cbxCLC"}
@@ -463,6 +464,13 @@ Public Class JobTests
         If part = ChipTypeOption.Si5351C_I2C_QSOP Then
             Then_(Sub(f) Nud(f, "nudFreq").Value = 50)
             Run(Input, "btnConfigClkin_Click")
+        ElseIf part = ChipTypeOption.Si5351A_I2C_MSOP Then ' and a down spread of 1.5 % on CLK0
+            Then_(Sub(f)
+                      Cbx(f, "cbxDirection").SelectedIndex = 1
+                      Nud(f, "nudSpreadAmount").Value = 1.5D
+                  End Sub)
+            Run(Input, "btnConfigSSC_Click")
+            CType(Ctl(Ctl(Gen, "CtlChannel0"), "cbxUseSSC"), CheckBox).Checked = True
         End If
         SetFreq(1, 10)
         MakePlan()
@@ -483,8 +491,10 @@ Public Class JobTests
             Assert.True(CType(Ctl(Ctl(Gen, "CtlChannel" & n), "cbxEnabled"), CheckBox).Checked)
         Next
         Select Case part
-            Case ChipTypeOption.Si5351A_I2C_QFN
+            Case ChipTypeOption.Si5351A_I2C_MSOP
                 Assert.Equal(1, Cbx(Input, "cbxCLA").SelectedIndex)
+                Assert.Equal(Si5351DUT.SpreadDirection.Up, Input.SSCOption)
+                Assert.Equal(0.015, Input.SSCAmount, 3)
             Case ChipTypeOption.Si5351B_I2C_QFN
                 Assert.Equal(3, Cbx(Input, "CbxPullRange").SelectedIndex)
                 Assert.Equal(Si5351DUT.ConvertPullRangeToKv(30), p.planB.Kv)
