@@ -328,7 +328,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub J12_UpdateStatus_ShowsRegister0Bits()
-        Start(ChipTypeOption.Si5351C_I2C_QFN)
+        Start(ChipTypeOption.Si5351A_I2C_QFN)
         SetBoardReg(0, &HA8)
         Run(_main, "btnUpdatestat_Click")
         Dim on_ = {"rbSyscal", "rbLOL_B", "rbLOL_A", "rbLOSclkin", "rbLOSxtal"}.Select(Function(n) CType(Ctl(_main, n), RadioButton).Checked)
@@ -544,7 +544,7 @@ Public Class JobTests
         Run(_main, "mnuHelp_Click")
         Dim arg As String = Path.Combine(dir, "arg")
         Assert.True(Pump(Function() File.Exists(arg)))
-        Assert.StartsWith("%PDF", File.ReadAllText(File.ReadAllText(arg).Replace("\", "/")))
+        Assert.StartsWith("%PDF", File.ReadAllText(File.ReadAllText(arg)))
     End Sub
 
     ''' <summary>
