@@ -1021,6 +1021,8 @@ Public Class frmMain
                 ElseIf _chipType.mode = 0 Then
                     ctlGenVCXO.CtlInputConfig1.SetXtalFrequency(rFreq)
                 ElseIf _chipType.mode = 1 Then
+                    ' A PLL-mode file names the crystal only when a plan runs on it.
+                    ctlGenPll.CtlInputConfig1.cbxEnableXtal.Checked = True
                     ctlGenPll.CtlInputConfig1.SetXtalFrequency(rFreq)
                 End If
             End If

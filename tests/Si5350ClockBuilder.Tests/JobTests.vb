@@ -453,8 +453,8 @@ Public Class JobTests
     <InlineData(ChipTypeOption.Si5351C_I2C_QSOP)>
     Public Sub J19_OpenRegisterMap_BringsThePlanBack(part As ChipTypeOption)
         Start(part, False)
-        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm (B), CLKIN 50 MHz (C), 1.5 % down spread (A),
-        ' 100 and 10 MHz out
+        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm (B), CLKIN 50 MHz (C), 1.5 % down spread on CLK0
+        ' (A, C), 100 and 10 MHz out
         Then_(Sub(f) Cbx(f, "cbxXtalB").SelectedIndex = 0)
         Run(Input, "btnConfigXtalA_Click")
         For Each c As String In {"cbxCLA", "cbxCLB", "cbxCLC"}
@@ -464,7 +464,9 @@ Public Class JobTests
         If part = ChipTypeOption.Si5351C_I2C_QSOP Then
             Then_(Sub(f) Nud(f, "nudFreq").Value = 50)
             Run(Input, "btnConfigClkin_Click")
-        ElseIf part = ChipTypeOption.Si5351A_I2C_MSOP Then ' and a down spread of 1.5 % on CLK0
+            CType(Ctl(Input, "cbxEnableXtal"), CheckBox).Checked = True
+        End If
+        If part <> ChipTypeOption.Si5351B_I2C_QFN Then ' and a down spread of 1.5 % on CLK0
             Then_(Sub(f)
                       Cbx(f, "cbxDirection").SelectedIndex = 1
                       Nud(f, "nudSpreadAmount").Value = 1.5D
@@ -493,14 +495,18 @@ Public Class JobTests
         Select Case part
             Case ChipTypeOption.Si5351A_I2C_MSOP
                 Assert.Equal(1, Cbx(Input, "cbxCLA").SelectedIndex)
-                Assert.Equal(Si5351DUT.SpreadDirection.Up, Input.SSCOption)
-                Assert.Equal(0.015, Input.SSCAmount, 3)
             Case ChipTypeOption.Si5351B_I2C_QFN
                 Assert.Equal(3, Cbx(Input, "CbxPullRange").SelectedIndex)
                 Assert.Equal(Si5351DUT.ConvertPullRangeToKv(30), p.planB.Kv)
-            Case Else ' the rows are on CLKIN
+            Case Else ' CLK0 on the crystal, CLK1 on CLKIN
+                Assert.Equal(1, Cbx(Input, "cbxCLC").SelectedIndex)
                 Assert.Equal(50000000.0, Input.ClkinFrequency.ConvertToDouble())
+                Assert.Equal(25000000.0, p.planA.fin.ConvertToDouble())
         End Select
+        If part <> ChipTypeOption.Si5351B_I2C_QFN Then
+            Assert.Equal(Si5351DUT.SpreadDirection.Up, Input.SSCOption)
+            Assert.Equal(0.015, Input.SSCAmount, 3)
+        End If
         If part <> ChipTypeOption.Si5351C_I2C_QSOP Then Assert.Equal(25000000.0, Input.GetXtalFrequency().ConvertToDouble())
         Run(_main, "BtnViewGetFreqPlan_Click")
         Assert.Equal(p.ToString(), Text("txBxFreqPlanDescription"))
