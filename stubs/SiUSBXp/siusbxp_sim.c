@@ -210,9 +210,11 @@ static void digipot(struct board *b, int s, const uint8_t *d, int dn, uint8_t *r
 
 /* ADC counts (10 bits of 2.5 V after a divider by 2) of the signal selected by exactly one bit of the
  * muxes: 0x4C inputs 0-4 supplies VDDO0..3/VDD, 5 P3V3, 7 P5V; 0x4D inputs 0-4 the same supplies at
- * the chip's pins, which read 10 ohm times the load higher. */
+ * the chip's pins, which read the sense resistor times the load higher: 20 ohm on the Si5351 boards
+ * (EVB types 7-9 and 20-22), 10 ohm on the others. */
 static int adc(struct board *b)
 {
+    double sense = (b->type >= 7 && b->type <= 9) || (b->type >= 20 && b->type <= 22) ? 0.020 : 0.010;
     unsigned sel = b->reg[0x4C][0][1] | (unsigned)b->reg[0x4D][0][1] << 8;
     double v = 0, full = 5.0;
     if (!sel || (sel & (sel - 1))) return 0;
@@ -220,7 +222,7 @@ static int adc(struct board *b)
     if (k < 5) v = b->on[k] ? b->v[k] : 0;
     else if (k == 5) v = 3.3;
     else if (k == 7) v = 5.0, full = 2.5 * 2.403921568627451;
-    else if (k >= 8 && k < 13) v = b->on[k - 8] ? b->v[k - 8] + b->load[k - 8] * 0.010 : 0;
+    else if (k >= 8 && k < 13) v = b->on[k - 8] ? b->v[k - 8] + b->load[k - 8] * sense : 0;
     int c = (int)(v / full * 1024 + 0.5);
     return c > 1023 ? 1023 : c;
 }

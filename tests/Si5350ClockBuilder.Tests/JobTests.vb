@@ -359,16 +359,14 @@ Public Class JobTests
             Dim m As String = Text("txtMeasure").Replace(vbCr, "")
             Dim parts As String() = m.Split({"VDDOA" & vbLf, "VDDOB" & vbLf, "VDDOC" & vbLf, "VDDOD" & vbLf}, StringSplitOptions.None)
             Assert.Equal(5, parts.Length)
-            ' every supply reads 3.30 V, its current follows its load and the power is their product
-            Dim k As Double = 0
+            ' every supply reads 3.30 V, its current is its load and the power is their product
             For i As Integer = 0 To 4
                 Dim v() As Double = parts(i).Split({"= "}, StringSplitOptions.None).Skip(1).Select(Function(x) CDbl(x.Split(" "c)(0))).ToArray()
                 Dim load As Integer = If(i = 0, 20, 4 * i)
-                If i = 0 Then k = v(1) / load
-                Assert.Equal({3.3, k * load}, v.Take(2))
+                Assert.Equal(3.3, v(0))
+                Assert.Equal(load, v(1), 0)
                 Assert.InRange(v(2), 3.3 * v(1) - 1, 3.3 * v(1) + 1)
             Next
-            Assert.True(k > 0)
             Assert.Equal("3.30 V", Text("txtBx_VDDVoltage"))
         Finally
             Environment.SetEnvironmentVariable("SIUSBXP_SIM_LOAD_MA", Nothing)
