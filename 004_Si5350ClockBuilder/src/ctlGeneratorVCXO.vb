@@ -1,4 +1,6 @@
 Imports FrequencyPlanner
+Imports BradeFen_Timing_Control_Panel
+Imports Utility
 Partial Public Class ctlGeneratorVCXO
 
     ''' <summary>

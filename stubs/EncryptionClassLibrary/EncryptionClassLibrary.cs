@@ -23,18 +23,17 @@ namespace EncryptionClassLibrary
                 _bytes = bytes;
             }
 
-            /// <summary>The bytes as UTF-8 text (a byte-order mark is dropped).</summary>
+            /// <summary>The bytes as UTF-8 text.</summary>
             public override string ToString()
             {
-                string text = Encoding.UTF8.GetString(_bytes);
-                return text.Length > 0 && text[0] == '\uFEFF' ? text.Substring(1) : text;
+                return Encoding.UTF8.GetString(_bytes);
             }
         }
 
         /// <summary>Symmetric cipher front; this stand-in decrypts nothing.</summary>
         public class Symmetric
         {
-            public enum Provider { DES, RC2, Rijndael, TripleDES }
+            public enum Provider { TripleDES }
 
             public Symmetric(Provider provider, bool useDefaultInitializationVector)
             {

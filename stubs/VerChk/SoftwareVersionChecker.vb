@@ -9,14 +9,10 @@ Imports System.Net
 Public Class SoftwareVersionChecker
     Public Const SETTING As String = "VERCHK_LATEST"
 
-    Private ReadOnly _appName As String
-    Private ReadOnly _flag As Boolean
     Private ReadOnly _currentVersion As String
     Private _newVersion As String = ""
 
     Public Sub New(appName As String, flag As Boolean, currentVersion As String)
-        _appName = appName
-        _flag = flag
         _currentVersion = currentVersion
     End Sub
 

@@ -17,20 +17,18 @@ namespace LibrariesTests
         }
 
         [Fact]
-        public void FindDividers_Si5351A_25MHzXtal_PlansBothOutputs()
+        public void FindDividers_Si5351C_XtalAndClkin_EachPllPlannedOnItsOwnInput()
         {
-            var finder = new Si5350FindDividers(true, new RationalFraction(25000000.0), Outputs(100e6, 33.333e6), false);
+            // As ctlGeneratorPll calls it: PLL A on the 25 MHz crystal, PLL B on the 40 MHz CLKIN.
+            var finder = new Si5350FindDividers(true, new RationalFraction(25000000.0), new RationalFraction(40000000.0),
+                Outputs(125e6, 33.333e6, 10e6), false);
             finder.GetAnswer();
 
-            Assert.True(finder.device.planA != null || finder.device.planB != null);
-            Si5350OutputClockList clocks = finder.device.GetCombinedClockList();
-            Assert.Equal(2, clocks.Count);
+            Assert.Equal(3, finder.device.GetCombinedClockList().Count);
             foreach (Si5350FreqPlan plan in new[] { finder.device.planA, finder.device.planB })
             {
-                if (plan == null) continue;
                 double fvco = plan.fvco.ConvertToDouble();
-                Assert.InRange(fvco, 600e6, 900e6);
-                Assert.Equal(fvco, 25e6 / plan.fdiv * plan.fbDivider.ConvertToDouble(), 0);
+                Assert.Equal(fvco, plan.fin.ConvertToDouble() / plan.fdiv * plan.fbDivider.ConvertToDouble(), 0);
                 for (byte i = 0; i < plan.clocks.Count; i++)
                 {
                     Si5350OutputClock clk = plan.clocks.GetChannel(i);

@@ -723,13 +723,13 @@ namespace FrequencyPlanner
 			}
 
 			// -1 means no Either output is a whole multiple of the pfd.
-			int tempPlace = FindMaxFoutSTFoutEqFinK(device.planA.pfd, fouts);
+			int tempPlace = FindMaxFoutSTFoutEqFinK(usePllA ? device.planA.pfd : device.planB.pfd, fouts);
 			if (tempPlace == -1)
 			{
 				return new ArrayList();
 			}
 			ArrayList idsA = FindEvenIDs(fouts.GetChannel((byte)tempPlace).fout, fouts.GetChannel((byte)tempPlace).rDivider, false);	// new general method
-			ArrayList plansA = ScanForValidPlans(true, true, idsA, (byte)tempPlace, usePllA, device.planA.fin, device.planA.fdiv, fouts);	// new general method
+			ArrayList plansA = ScanForValidPlans(true, true, idsA, (byte)tempPlace, usePllA, usePllA ? device.planA.fin : device.planB.fin, usePllA ? device.planA.fdiv : device.planB.fdiv, fouts);	// new general method
 			if (usePllA)
 			{
 				bestChannelNumA = tempPlace;
@@ -777,7 +777,7 @@ namespace FrequencyPlanner
 					if (temp.Count > 0)
 					{
 						allPossFinalPlans =
-							ScanForValidPlans(false, false, temp, i, usePllA, device.planA.fin, device.planA.fdiv, fouts);
+							ScanForValidPlans(false, false, temp, i, usePllA, usePllA ? device.planA.fin : device.planB.fin, usePllA ? device.planA.fdiv : device.planB.fdiv, fouts);
 						if (allPossFinalPlans.Count > 0)
 						{
 							allPossPlans.AddRange(allPossFinalPlans);
@@ -842,7 +842,7 @@ namespace FrequencyPlanner
 							if (temp.Count > 0)
 							{
 								allPossFinalPlans =
-									ScanForValidPlans(false, false, temp, i, false, device.planA.fin, device.planA.fdiv, aPlanA.clocks);
+									ScanForValidPlans(false, false, temp, i, false, device.planB.fin, device.planB.fdiv, aPlanA.clocks);
 								if (allPossFinalPlans.Count > 0)
 								{
 									allPossPlans.AddRange(allPossFinalPlans);
