@@ -34,11 +34,9 @@
  *                        (# comments; addresses 256-511 go to page 1), loaded into every board
  *   SIUSBXP_SIM_READONLY comma list of decimal DUT register addresses (0-255, page 0) that keep
  *                        their value on a write, as a chip's read-only registers do (default none)
- *   SIUSBXP_SIM_LOG      file that gets one line per OPEN/CLOSE/FLUSH/W/R (default none)
  */
 #include <ctype.h>
 #include <pthread.h>
-#include <stdarg.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -69,28 +67,8 @@ static struct { uint32_t h; int b, qn; uint8_t q[512]; } H[MAXH];   /* h 0 = fre
 static uint32_t next_h = 0x100;
 static uint8_t fw_major, fw_minor, ack[128], ro[256];
 static int rd_timeout = 5000, wr_timeout = 5000;
-static char sig[8192], logpath[512];
+static char sig[8192];
 static pthread_mutex_t mu = PTHREAD_MUTEX_INITIALIZER;
-
-static void lg(const char *fmt, ...)
-{
-    if (!*logpath) return;
-    FILE *f = fopen(logpath, "a");
-    if (!f) return;
-    va_list ap;
-    va_start(ap, fmt);
-    vfprintf(f, fmt, ap);
-    va_end(ap);
-    fclose(f);
-}
-
-static void lgbytes(const char *tag, uint32_t h, const uint8_t *p, int n)
-{
-    if (!*logpath) return;
-    char s[3 * 64 + 1] = "";
-    for (int i = 0; i < n && i < 64; i++) sprintf(s + 3 * i, " %02X", p[i]);
-    lg("%s h=%u%s\n", tag, h, s);
-}
 
 static const char *env(const char *name, const char *dflt)
 {
@@ -144,7 +122,6 @@ static void settings(void)
     char s[sizeof sig] = "", t[64];
     for (int i = 0; i < 9; i++)
         snprintf(s + strlen(s), sizeof s - strlen(s), "%s=%s;", names[i], env(names[i], ""));
-    snprintf(logpath, sizeof logpath, "%s", env("SIUSBXP_SIM_LOG", ""));
     if (nb >= 0 && !strcmp(s, sig)) return;
     strcpy(sig, s);
 
@@ -346,7 +323,6 @@ API SI_Open(uint32_t dwDevice, uint32_t *cyHandle)
     H[i].b = (int)dwDevice;
     H[i].qn = 0;
     *cyHandle = H[i].h;
-    lg("OPEN dev=%u h=%u\n", dwDevice, H[i].h);
     return unlock(SI_SUCCESS);
 }
 
@@ -356,7 +332,6 @@ API SI_Close(uint32_t cyHandle)
     int i = slot(cyHandle);
     if (i < 0) return unlock(SI_INVALID_HANDLE);        /* a repeated close fails quietly */
     H[i].h = 0;
-    lg("CLOSE h=%u\n", cyHandle);
     return unlock(SI_SUCCESS);
 }
 
@@ -369,7 +344,6 @@ API SI_Write(uint32_t cyHandle, uint8_t *lpBuffer, int32_t dwBytesToWrite, int32
     if (i < 0) return unlock(SI_INVALID_HANDLE);
     if (H[i].b >= nb) return unlock(SI_DEVICE_IO_FAILED);   /* board gone after a re-enumeration */
     if (dwBytesToWrite < 1 || dwBytesToWrite > 4096) return unlock(SI_INVALID_REQUEST_LENGTH);
-    lgbytes("W", cyHandle, lpBuffer, dwBytesToWrite);
     int len = mcu(&B[H[i].b], lpBuffer, dwBytesToWrite, r);
     if (len > 0 && H[i].qn + len <= (int)sizeof H[i].q) {
         memcpy(H[i].q + H[i].qn, r, (size_t)len);
@@ -392,7 +366,6 @@ API SI_Read(uint32_t cyHandle, uint8_t *lpBuffer, int32_t dwBytesToRead, int32_t
     memmove(H[i].q, H[i].q + k, (size_t)(H[i].qn - k));
     H[i].qn -= k;
     *lpdwBytesReturned = k;
-    lgbytes("R", cyHandle, lpBuffer, k);
     return unlock(SI_SUCCESS);
 }
 
@@ -429,6 +402,5 @@ API SI_FlushBuffers(uint32_t cyHandle, uint8_t flushTransmit, uint8_t flushRecei
     int i = slot(cyHandle);
     if (i < 0) return unlock(SI_INVALID_HANDLE);
     if (flushReceived) H[i].qn = 0;
-    lg("FLUSH h=%u\n", cyHandle);
     return unlock(SI_SUCCESS);
 }

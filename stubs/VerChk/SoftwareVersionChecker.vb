@@ -1,10 +1,9 @@
 ' Stand-in for the outside update-check client VerChk.SoftwareVersionChecker. The real client asks
 ' the maker's server, which can't be had here. This one reads the newest version from a setting
-' that points at this machine: the environment variable VERCHK_LATEST names a file path or a
-' loopback URL (http://127.0.0.1/... or http://localhost/...) whose content is the newest version,
-' e.g. "6.6". With no setting it finds no version. Only the members that 004 calls are here.
+' that points at this machine: the environment variable VERCHK_LATEST names a file whose content
+' is the newest version, e.g. "6.6". With no setting it finds no version. Only the members that
+' 004 calls are here.
 Imports System.IO
-Imports System.Net
 
 Public Class SoftwareVersionChecker
     Public Const SETTING As String = "VERCHK_LATEST"
@@ -29,18 +28,7 @@ Public Class SoftwareVersionChecker
         Dim source As String = Environment.GetEnvironmentVariable(SETTING)
         If String.IsNullOrEmpty(source) Then Return False
 
-        Dim text As String
-        Dim uri As Uri = Nothing
-        If Uri.TryCreate(source, UriKind.Absolute, uri) AndAlso Not uri.IsFile Then
-            If Not uri.IsLoopback Then Throw New InvalidOperationException(SETTING & " must name this machine: " & source)
-            Using client As New WebClient()
-                text = client.DownloadString(uri)
-            End Using
-        Else
-            text = File.ReadAllText(source)
-        End If
-
-        _newVersion = text.Trim()
+        _newVersion = File.ReadAllText(source).Trim()
         Return New Version(_newVersion) > New Version(_currentVersion)
     End Function
 End Class
