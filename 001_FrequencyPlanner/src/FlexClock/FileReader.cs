@@ -307,7 +307,7 @@ namespace FlexClock
             String lineRead;
             double value = -1;
             
-            for (int i = 0; i < headerLines.Count-1; i++)
+            for (int i = 0; i < headerLines.Count; i++)
             {
                 //need to look for the '=' just after the parameter to avoid splits on the parameter name (ex.:headerLines[3] = #FVCO(MHz)=23760)
                 lineRead = (String)headerLines[i];
@@ -330,7 +330,7 @@ namespace FlexClock
             String lineRead;
             String chipStr;
 
-            for (int i = 0; i < headerLines.Count - 1; i++)
+            for (int i = 0; i < headerLines.Count; i++)
             {
                 //need to look for the '=' just after the parameter to avoid splits on the parameter name (ex.:headerLines[3] = #FVCO(MHz)=23760)
                 lineRead = (String)headerLines[i];
@@ -361,7 +361,7 @@ namespace FlexClock
         {
             String lineRead;
 
-            for (int i = 0; i < headerLines.Count - 1; i++)
+            for (int i = 0; i < headerLines.Count; i++)
             {
                 //need to look for the '=' just after the parameter to avoid splits on the parameter name (ex.:headerLines[3] = #FVCO(MHz)=23760)
                 lineRead = (String)headerLines[i];
