@@ -1143,7 +1143,7 @@ namespace FlexClock
                 else if (direction == SpreadDirection.Center)
                 {
                     spreadRateFraction = upStepFraction * nStepFraction / multisynthValue / new FrequencyPlanner.RationalFraction(128);
-                    double spreadRateFracDouble = (spreadRateFraction / (oneFraction + spreadRateFraction)).ConvertToDouble();
+                    double spreadRateFracDouble = (spreadRateFraction / (oneFraction - spreadRateFraction)).ConvertToDouble();
                     return spreadRateFracDouble;
                 }
                 else
