@@ -591,10 +591,10 @@ namespace FlexClockEVB
 
                 // check if pin is outputting
                 b = (byte)(pinDriveState & (byte)(Math.Pow(2, _pin._pin)));
-                // A set drive bit is reported as HIGHZ, and the pin must then read 1, otherwise
-                // this throws. With the bit clear, the read level alone gives LOGIC_0 or LOGIC_1.
-                if (b > 0)
-                {   // if so, then it should be hi
+                // A clear drive bit is reported as HIGHZ, and the pin must then read 1, otherwise
+                // this throws. With the bit set, the read level alone gives LOGIC_0 or LOGIC_1.
+                if (b == 0)
+                {   // if not, then it should be hi
                     if (readPin == 0x01)
                     {
                         _pinOption = PinOption.HIGHZ;
