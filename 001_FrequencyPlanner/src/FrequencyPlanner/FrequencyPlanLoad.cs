@@ -293,9 +293,7 @@ namespace FrequencyPlanner
                 }
 
                 string str1 = strs[0].TrimEnd(new char[] { 'V' });
-                // double.Parse uses the current culture, so the voltage text must use that
-                // culture's decimal separator.
-                double outputType = double.Parse(str1);
+                double outputType = double.Parse(str1, System.Globalization.CultureInfo.InvariantCulture);
                 string outputMode = strs[1].Trim();
 
                 FlexClock.OutputDriver.OutputType drvType = FlexClock.OutputDriver.GetOutputType(outputType, outputMode);
@@ -330,7 +328,7 @@ namespace FrequencyPlanner
                 }
 
                 string str1 = strs[0].TrimEnd(new char[] { 'V' });
-                double outputType = double.Parse(str1);
+                double outputType = double.Parse(str1, System.Globalization.CultureInfo.InvariantCulture);
                 string mode = strs[1].Trim();
 
                 FlexClock.OutputDriver.OutputType drvType = FlexClock.OutputDriver.GetOutputType(outputType, mode);
@@ -357,12 +355,12 @@ namespace FrequencyPlanner
         {
             rowNumber = rowNumber - 1; //rowNumber start from 1; subtract 1 from it
 
-            RationalFraction finHz = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][INPUT_FREQ]) );
+            RationalFraction finHz = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][INPUT_FREQ], System.Globalization.CultureInfo.InvariantCulture) );
             RationalFraction[] foutsHz = new RationalFraction[4];
-            foutsHz[0] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ0]) );
-            foutsHz[1] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ1]));
-            foutsHz[2] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ2]));
-            foutsHz[3] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ3]));
+            foutsHz[0] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ0], System.Globalization.CultureInfo.InvariantCulture) );
+            foutsHz[1] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ1], System.Globalization.CultureInfo.InvariantCulture));
+            foutsHz[2] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ2], System.Globalization.CultureInfo.InvariantCulture));
+            foutsHz[3] = GetActualNumber(double.Parse((string)_plans.Rows[rowNumber][OUTPUT_FREQ3], System.Globalization.CultureInfo.InvariantCulture));
 
             FrequencyPlanPLLScanAdvanced FPPPLOpt = new FrequencyPlanPLLScanAdvanced();
             // The search result is passed to FindBestSolution with 0 without checking whether any
