@@ -217,8 +217,8 @@ namespace FrequencyPlanner
 		public override int GetHashCode()
 		{
 			// The hash depends only on the value (w*d+n)/d, so objects whose fields are Equals
-			// always hash alike. Example: 1/2 gives 2^29.
-			return Convert.ToInt32( Math.Pow(2,30) * (w*d+n)/d );
+			// always hash alike. The value is taken as a double and its own hash is returned.
+			return ( (w*d+n)/(double)d ).GetHashCode();
 		}
 		#endregion
 
