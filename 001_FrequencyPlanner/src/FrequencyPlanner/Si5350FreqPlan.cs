@@ -334,7 +334,7 @@ namespace FrequencyPlanner
             NewCopy.error = this.error;
             NewCopy.phaseOffsetns = this.phaseOffsetns;
             NewCopy.originalLocation = this.originalLocation;
-			NewCopy.actualFout = actualFout;
+			NewCopy.actualFout = (RationalFraction)actualFout.Clone();
 
             return NewCopy;
         }
