@@ -451,8 +451,8 @@ Public Class JobTests
     <InlineData(ChipTypeOption.Si5351C_I2C_QSOP)>
     Public Sub J19_OpenRegisterMap_BringsThePlanBack(part As ChipTypeOption)
         Start(part, False)
-        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm (B), CLKIN 50 MHz (C), 1.5 % down spread on CLK0
-        ' (A, C), 100 and 10 MHz out
+        ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm (B), CLKIN 50 MHz (C), 1.5 % down (A) or center (C)
+        ' spread on CLK0, 100 and 10 MHz out
         Then_(Sub(f) Cbx(f, "cbxXtalB").SelectedIndex = 0)
         Run(Input, "btnConfigXtalA_Click")
         For Each c As String In {"cbxCLA", "cbxCLB", "cbxCLC"}
@@ -464,9 +464,10 @@ Public Class JobTests
             Run(Input, "btnConfigClkin_Click")
             CType(Ctl(Input, "cbxEnableXtal"), CheckBox).Checked = True
         End If
-        If part <> ChipTypeOption.Si5351B_I2C_QFN Then ' and a down spread of 1.5 % on CLK0
+        Dim ssc As Si5351DUT.SpreadDirection = If(part = ChipTypeOption.Si5351C_I2C_QSOP, Si5351DUT.SpreadDirection.Center, Si5351DUT.SpreadDirection.Up)
+        If part <> ChipTypeOption.Si5351B_I2C_QFN Then ' and a spread of 1.5 % on CLK0
             Then_(Sub(f)
-                      Cbx(f, "cbxDirection").SelectedIndex = 1
+                      Cbx(f, "cbxDirection").SelectedIndex = ssc
                       Nud(f, "nudSpreadAmount").Value = 1.5D
                   End Sub)
             Run(Input, "btnConfigSSC_Click")
@@ -502,8 +503,8 @@ Public Class JobTests
                 Assert.Equal(25000000.0, p.planA.fin.ConvertToDouble())
         End Select
         If part <> ChipTypeOption.Si5351B_I2C_QFN Then
-            Assert.Equal(Si5351DUT.SpreadDirection.Up, Input.SSCOption)
-            Assert.Equal(0.015, Input.SSCAmount, 3)
+            Assert.Equal(ssc, Input.SSCOption)
+            Assert.Equal(0.015, Input.SSCAmount, 4)
         End If
         If part <> ChipTypeOption.Si5351C_I2C_QSOP Then Assert.Equal(25000000.0, Input.GetXtalFrequency().ConvertToDouble())
         Run(_main, "BtnViewGetFreqPlan_Click")

@@ -1071,17 +1071,17 @@ namespace Si5351
 
                     if (direction == SpreadDirection.Center)
                     {
-                        // Center spread: the down step uses r/(1 − r) and the up step uses r/(1 +
+                        // Center spread: the up step uses r/(1 − r) and the down step uses r/(1 +
                         // r), both scaled by the multisynth and 128 and divided by the step count.
                         // Mode 1 is center.
                         RationalFraction large = multisynth * num128 * spreadRateRational / (num1 - spreadRateRational) / nSteps;
                         RationalFraction small = multisynth * num128 * spreadRateRational / (spreadRateRational + num1) / nSteps;
-                        dn_sscStepSize_s = large.w;
-                        dn_sscStepSize_n = large.n;
-                        dn_sscStepSize_d = large.d;
-                        up_sscStepSize_s = small.w;
-                        up_sscStepSize_n = small.n;
-                        up_sscStepSize_d = small.d;
+                        dn_sscStepSize_s = small.w;
+                        dn_sscStepSize_n = small.n;
+                        dn_sscStepSize_d = small.d;
+                        up_sscStepSize_s = large.w;
+                        up_sscStepSize_n = large.n;
+                        up_sscStepSize_d = large.d;
                         mode = (byte)1;
                     }
                     else if (direction == SpreadDirection.Up)
