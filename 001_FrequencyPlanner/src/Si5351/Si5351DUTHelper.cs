@@ -827,9 +827,9 @@ namespace Si5351
         /// <returns></returns>
         public Si5350Blocks CalculateFvcos(Si535xDef deviceType, Si5350Blocks config)
         {
-            // fvco = pfd × fbDivider. In Generator mode pfd is the input itself. In PLL mode plan
-            // A divides by fdiv only when it is not on the crystal, and plan B divides by fdiv in
-            // both cases. For example, 50 MHz with fdiv 2 and fbDivider 36 gives pfd 25 MHz and
+            // fvco = pfd × fbDivider. In Generator mode pfd is the input itself. In PLL mode each
+            // plan divides by fdiv only when it is not on the crystal, as GetPLL does.
+            // For example, 50 MHz with fdiv 2 and fbDivider 36 gives pfd 25 MHz and
             // fvco 900 MHz. Both plans must be present, and the same config object is changed and
             // returned.
             if (deviceType.mode == Si5350FindDividers.Si5350Mode.Generator)
@@ -852,7 +852,14 @@ namespace Si5351
                 }
                 config.planA.fvco = config.planA.pfd * config.planA.fbDivider;
 
-                config.planB.pfd = config.planB.fin / (decimal)config.planB.fdiv;
+                if (config.planB.useCrystal)
+                {
+                    config.planB.pfd = config.planB.fin;
+                }
+                else
+                {
+                    config.planB.pfd = config.planB.fin / (decimal)config.planB.fdiv;
+                }
                 config.planB.fvco = config.planB.pfd * config.planB.fbDivider;
             }
 
