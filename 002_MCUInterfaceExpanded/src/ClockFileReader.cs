@@ -43,8 +43,13 @@ namespace MCUInterfaceExpanded
             FileInfo tmpFileInfo = new FileInfo(tempFilename);
             tmpFileInfo.Attributes = FileAttributes.Temporary;
 
-            // A file with no lines makes GetRange(0, -1) throw.
+            // A file with no lines is invalid.
             List<string> lines = File.ReadAllLines(filename).ToList();
+            if (lines.Count == 0)
+            {
+                File.Delete(tempFilename);
+                return false;
+            }
 
             // The lines are written back with a line terminator after each one and in the default
             // encoding, so the hash matches only when the original file used the same line endings
