@@ -487,8 +487,8 @@ namespace MCUInterfaceExpanded
             StatusLogFile.WriteLine("Communicate with Slave Device", packet);
 
             // The reply length is exactly the number of bytes requested from the slave, and byte 0
-            // must be 0 (see PerformUSBCommunication). If zero bytes are requested, the response
-            // array is empty and indexing byte 0 fails.
+            // must be 0 (see PerformUSBCommunication). If zero bytes are requested, no reply is
+            // read and an empty array is returned.
             return DoATransaction(ref packet, numberOfBytesToReceiveFromSlave, "CommunicateWithSlaveDevice", timeout_ms);
         }
 
@@ -743,6 +743,9 @@ namespace MCUInterfaceExpanded
                 throw new CommunicationException(
                     retValue, methodName + ": SI_Write failed. number of bytes attempted = "
                     + packet.Length.ToString() + " number of bytes written = " + numberOfBytesWritten.ToString() + " Details: " + USBXpress.GetUSBXpressError(retValue));
+
+            if (numBytesToRead == 0)
+                return responseByteArray;
 
             // With timeout_ms <= 0 the queue is not polled, and SI_Read is relied on to block up
             // to the 5000 ms read timeout.
