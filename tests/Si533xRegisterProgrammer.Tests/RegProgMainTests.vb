@@ -130,7 +130,7 @@ Public Class RegProgMainTests
     End Function
 
     <Fact>
-    Public Sub J1_SelectEvb_ListsTheBoardAndPowersIt()
+    Public Sub SelectEvb_ListsTheBoardAndPowersIt()
         Evb().SetSupply(Si5338CustEvb.PowerSupply.VDD, 2.5)
         Start()
         Assert.Equal(SN, _listed)
@@ -145,7 +145,7 @@ Public Class RegProgMainTests
     <InlineData(EVBType.Field, True)>
     <InlineData(EVBType.Si5338_Connector, True)>
     <InlineData(EVBType.Performance, False)>
-    Public Sub J1_PowerMenu_OnlyForBoardsWhoseSupplyIsDriven(type As EVBType, enabled As Boolean)
+    Public Sub PowerMenu_OnlyForBoardsWhoseSupplyIsDriven(type As EVBType, enabled As Boolean)
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_EVBTYPE", CInt(type).ToString())
         Start()
         Assert.EndsWith("EVB selected and I2C configured", Status())
@@ -161,7 +161,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J2_SingleWrite_HexAndDecimal()
+    Public Sub SingleWrite_HexAndDecimal()
         Start()
         Ctl(_form, "nudAddress").Value = 16
         Ctl(_form, "nudWriteData").Value = &HA5
@@ -174,7 +174,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J3_SingleRead()
+    Public Sub SingleRead()
         SetReg(20, &H5A)
         Start()
         Ctl(_form, "nudAddress").Value = 20
@@ -184,7 +184,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J4_BatchWrite()
+    Public Sub BatchWrite()
         Start()
         Table().Rows.Add("30", "3C")
         Table().Rows.Add("31", "F")
@@ -196,7 +196,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J5_BatchRead_SkipsAnAddressOutOfRange()
+    Public Sub BatchRead_SkipsAnAddressOutOfRange()
         SetReg(40, &H7E)
         Start()
         Table().Rows.Add("600", "0")
@@ -209,7 +209,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J6_BatchWriteAndVerify()
+    Public Sub BatchWriteAndVerify()
         ' register 0 of the simulated chip is read-only, as a status register is
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_READONLY", "0")
         Try
@@ -228,7 +228,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J7_GridEditing_DefaultsBadCellsAndLocksReadColumns()
+    Public Sub GridEditing_DefaultsBadCellsAndLocksReadColumns()
         Start(False)
         Dim r As DataRow = Table().Rows.Add("5", "1")
         Assert.Equal("-1", r("read value"))
@@ -246,7 +246,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J8_CommandSetAddress_PointerStaysForTheNextOpen()
+    Public Sub CommandSetAddress_PointerStaysForTheNextOpen()
         SetReg(60, &H33)
         Start()
         Ctl(_form, "nudAddressOnCmdTab").Value = 60
@@ -259,7 +259,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J9_CommandWrite_HexAndDecimal()
+    Public Sub CommandWrite_HexAndDecimal()
         SetReg(61, 0)
         Start()
         Ctl(_form, "nudWriteSimpleHex").Value = &H44
@@ -272,7 +272,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J10_CommandRead()
+    Public Sub CommandRead()
         SetReg(62, &HC8)
         Start()
         Run(_form, "btnReadSimple_Click")
@@ -281,7 +281,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J11_New_ClearsTheMap()
+    Public Sub New_ClearsTheMap()
         Start(False)
         Table().Rows.Add("1", "2")
         Run(_form, "mnuNew_Click")
@@ -290,7 +290,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J12_OpenFile_LoadsRowsOrRejectsABadLine()
+    Public Sub OpenFile_LoadsRowsOrRejectsABadLine()
         Start(False)
         TempFile("# sample" & vbLf & "  6,08h" & vbLf & " 16,A5h" & vbLf & " 27,70h   # comment" & vbLf & "255,0h" & vbLf)
         Run(_form, "mnuOpen_Click")
@@ -304,7 +304,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J13_SaveReadData()
+    Public Sub SaveReadData()
         SetReg(70, &HA)
         Start()
         Table().Rows.Add("70", "0")
@@ -316,7 +316,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J14_SaveWriteData()
+    Public Sub SaveWriteData()
         Start(False)
         Table().Rows.Add("  6", "8")
         Dim name As String = TempFile()
@@ -325,7 +325,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J15_Exit_ClosesTheWindow()
+    Public Sub Exit_ClosesTheWindow()
         Start(False)
         Run(_form, "mnuExit_Click")
         Pump(Function() _form.IsDisposed)
@@ -333,7 +333,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J16_PowerSupply_SetsTheBoardVdd()
+    Public Sub PowerSupply_SetsTheBoardVdd()
         Start()
         Run(_form, "mnu1V8_Click")
         Assert.True(Ctl(_form, "mnu1V8").Checked AndAlso Not Ctl(_form, "mnu3V3").Checked)
@@ -341,7 +341,7 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J17_Help_OpensTheUserGuide()
+    Public Sub Help_OpensTheUserGuide()
         Dim copy As String = TempFile()
         Dim viewer As String = copy & ".sh"
         File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "cp ""$1"" " & copy & vbLf)
@@ -354,14 +354,14 @@ Public Class RegProgMainTests
     End Sub
 
     <Fact>
-    Public Sub J18_ReadMcuVersion()
+    Public Sub ReadMcuVersion()
         Start()
         Run(_form, "mnuFirmware_Click")
         Assert.Equal("MCU Firmware Version: 1.23", _messages.Single())
     End Sub
 
     <Fact>
-    Public Sub J19_About()
+    Public Sub About()
         Start(False)
         Run(_form, "mnuAbout_Click")
         Assert.StartsWith("Register Programmer 1.0.0.0" & vbCrLf & "Copyright ", _messages.Single())

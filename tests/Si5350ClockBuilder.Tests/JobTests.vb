@@ -4,9 +4,9 @@ Imports FrequencyPlanner
 Imports Si5351
 
 ''' <summary>
-''' One test a job of 004 (J3-J27 but J20): the real frmMain under Xvfb, its controls set and its
-''' handlers run, with the simulated Si5351 board (stubs/SiUSBXp) behind it. Dialogs are answered
-''' from a timer: the next answers a job needs are queued in _next.
+''' One test a job of 004, but the start and the NVM wizard: the real frmMain under Xvfb, its
+''' controls set and its handlers run, with the simulated Si5351 board (stubs/SiUSBXp) behind it.
+''' Dialogs are answered from a timer: the next answers a job needs are queued in _next.
 ''' </summary>
 Public Class JobTests
     Implements IDisposable
@@ -169,7 +169,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J03_ChipOnABoardForAnotherPart_IsRefused()
+    Public Sub ChipOnABoardForAnotherPart_IsRefused()
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_EVBTYPE", CInt(EVBType.SI5351B_EVB).ToString())
         Start(ChipTypeOption.Si5351A_I2C_QFN)
         Assert.Equal("The connected EVB cannot run with the Si5351A-x-GM. Please connect a different EVB or device.", _ans.Messages.Single())
@@ -178,7 +178,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J04_Connect_OpensTheBoard()
+    Public Sub Connect_OpensTheBoard()
         Start(ChipTypeOption.Si5351A_I2C_QSOP, False)
         Run(_main, "mnuConnect_Click")
         Assert.Equal("Si5351 ClockBuilder Desktop - Si5351A-x-GU - EVB: " & SN & " - I2C: 0x60", _main.Text)
@@ -188,7 +188,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J05_Disconnect_ClosesTheBoard()
+    Public Sub Disconnect_ClosesTheBoard()
         Start(ChipTypeOption.Si5351A_I2C_QFN)
         Run(_main, "mnuDisconnect_Click")
         Assert.Equal("Si5351 ClockBuilder Desktop - Si5351A-x-GM", _main.Text)
@@ -198,7 +198,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J06_InputConfiguration_GoesIntoThePlan()
+    Public Sub InputConfiguration_GoesIntoThePlan()
         Start(ChipTypeOption.Si5351B_I2C_QFN, False)
         Then_(Sub(f) Cbx(f, "cbxXtalB").SelectedIndex = 0)
         Run(Input, "btnConfigXtalA_Click")
@@ -230,7 +230,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J07_OutputChannel_FeaturesAndManualAssignment()
+    Public Sub OutputChannel_FeaturesAndManualAssignment()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         CType(Ctl(Ctl(Gen, "CtlOutClkAssign1"), "rbOutClkMan"), RadioButton).Checked = True
         ' CLK2 as a fraction 33 1/3 MHz, 4 mA, high-Z when disabled, inverted, 2 ns offset
@@ -262,7 +262,7 @@ Public Class JobTests
     <InlineData(ChipTypeOption.Si5351A_I2C_MSOP)>
     <InlineData(ChipTypeOption.Si5351B_I2C_QSOP)>
     <InlineData(ChipTypeOption.Si5351C_I2C_QFN)>
-    Public Sub J08_CreatePlan_AppliesItToTheRegisterMap(part As ChipTypeOption)
+    Public Sub CreatePlan_AppliesItToTheRegisterMap(part As ChipTypeOption)
         Start(part, False)
         If part = ChipTypeOption.Si5351C_I2C_QFN Then
             ' CLKIN 50 MHz with the crystal off
@@ -289,7 +289,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J09_ViewPlanDetails_ShowsThePlan()
+    Public Sub ViewPlanDetails_ShowsThePlan()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         MakePlan()
         Run(Gen, "llViewPlanDetails_LinkClicked", Nothing, Nothing)
@@ -298,7 +298,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J10_GetFrequencyPlan_FromTheTabAndFromAFile()
+    Public Sub GetFrequencyPlan_FromTheTabAndFromAFile()
         Start(ChipTypeOption.Si5351A_I2C_QFN)
         MakePlan()
         Run(_main, "BtnViewGetFreqPlan_Click")
@@ -312,7 +312,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J11_ApplyToDevice_WritesThePlanToTheBoard()
+    Public Sub ApplyToDevice_WritesThePlanToTheBoard()
         Start(ChipTypeOption.Si5351A_I2C_QFN)
         For a As Integer = 15 To 172
             SetBoardReg(a, &H5A)
@@ -327,7 +327,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J12_UpdateStatus_ShowsRegister0Bits()
+    Public Sub UpdateStatus_ShowsRegister0Bits()
         Start(ChipTypeOption.Si5351A_I2C_QFN)
         SetBoardReg(0, &HA8)
         Run(_main, "btnUpdatestat_Click")
@@ -336,7 +336,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J13_ReadVdd_ShowsTheBoardsSupply()
+    Public Sub ReadVdd_ShowsTheBoardsSupply()
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_EVBTYPE", CInt(EVBType.SI5351B_EVB).ToString())
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_VDD", "2.5")
         Try
@@ -351,7 +351,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J14_MeasurePower_ShowsVddAndTheOutputSupplies()
+    Public Sub MeasurePower_ShowsVddAndTheOutputSupplies()
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_LOAD_MA", "4,8,12,16,20")
         Try
             Start(ChipTypeOption.Si5351A_I2C_QFN)
@@ -388,7 +388,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J15_SendToFlash_StoresThePlansRegisters()
+    Public Sub SendToFlash_StoresThePlansRegisters()
         Start(ChipTypeOption.ADYO)
         EvbTab()
         Assert.True(CType(Ctl(_main, "btn_SendToFlash"), Button).Visible)
@@ -403,7 +403,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J16_SendNvmToFlash_OnlyWhenThePartSaysSo()
+    Public Sub SendNvmToFlash_OnlyWhenThePartSaysSo()
         Start(ChipTypeOption.ADYO)
         SetBoardReg(42, &H37)
         SetBoardReg(204, 0)
@@ -415,7 +415,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J17_SaveRegisterMap_WritesTheFile()
+    Public Sub SaveRegisterMap_WritesTheFile()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         MakePlan()
         TempFile(".txt")
@@ -431,7 +431,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J18_SaveCHeader_WritesTheRegisters()
+    Public Sub SaveCHeader_WritesTheRegisters()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         MakePlan()
         TempFile(".h")
@@ -449,7 +449,7 @@ Public Class JobTests
     <InlineData(ChipTypeOption.Si5351A_I2C_MSOP)>
     <InlineData(ChipTypeOption.Si5351B_I2C_QFN)>
     <InlineData(ChipTypeOption.Si5351C_I2C_QSOP)>
-    Public Sub J19_OpenRegisterMap_BringsThePlanBack(part As ChipTypeOption)
+    Public Sub OpenRegisterMap_BringsThePlanBack(part As ChipTypeOption)
         Start(part, False)
         ' a saved plan: 25 MHz crystal, 6 pF, ±30 ppm (B), CLKIN 50 MHz (C), 1.5 % down (A) or center (C)
         ' spread on CLK0, 100 and 10 MHz out
@@ -512,7 +512,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J21_FirmwareVersion_IsTheBoards()
+    Public Sub FirmwareVersion_IsTheBoards()
         Environment.SetEnvironmentVariable("SIUSBXP_SIM_FW", "1.23")
         Try
             Start(ChipTypeOption.Si5351A_I2C_QFN)
@@ -524,7 +524,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J22_About_ShowsTheRelease()
+    Public Sub About_ShowsTheRelease()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         Run(_main, "mnuAbout_Click")
         Assert.StartsWith("Si5351 ClockBuilder Desktop ", _ans.Messages.Single())
@@ -542,7 +542,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J23_Help_HandsTheGuideToTheViewer()
+    Public Sub Help_HandsTheGuideToTheViewer()
         Dim dir As String = Recorder("viewer")
         Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Path.Combine(dir, "viewer"))
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
@@ -553,11 +553,11 @@ Public Class JobTests
     End Sub
 
     ''' <summary>
-    ''' J24, J25: the pages go to Process.Start, which needs a desktop's opener (xdg-open). The test
+    ''' Get Latest Version and Use ClockBuilder Web: the pages go to Process.Start, which needs a desktop's opener (xdg-open). The test
     ''' hides any opener (PATH empty), so the call fails here instead of reaching the network.
     ''' </summary>
     <Fact>
-    Public Sub J24_J25_VendorPages_GoToProcessStart()
+    Public Sub VendorPages_GoToProcessStart()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         Dim path_ As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", Path.GetTempPath())
@@ -573,14 +573,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J26_Exit_ClosesTheProgram()
+    Public Sub Exit_ClosesTheProgram()
         Start(ChipTypeOption.Si5351A_I2C_QFN, False)
         Run(_main, "mnuExit_Click")
         Assert.True(_main.IsDisposed OrElse Not _main.Visible)
     End Sub
 
     <Fact>
-    Public Sub J27_MessageBox_ShowsAndHidesTheDetails()
+    Public Sub MessageBox_ShowsAndHidesTheDetails()
         Dim seen As New List(Of String)
         _details = Sub(f)
                        For i As Integer = 1 To 2

@@ -2,7 +2,7 @@ Imports MCUInterfaceExpanded
 Imports Si5351
 
 ''' <summary>
-''' The NVM wizard (J20): menu "Create NVM File and Custom Part Number (Si5351)..." on frmMain with
+''' The NVM wizard: menu "Create NVM File and Custom Part Number (Si5351)..." on frmMain with
 ''' an Si5351A plan made on the plan tab, the wizard answered, and the file it saves.
 ''' </summary>
 Public Class NVMWizardTests

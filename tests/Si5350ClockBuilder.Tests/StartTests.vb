@@ -2,7 +2,7 @@ Imports FlexClockEVB
 Imports Si5351
 
 ''' <summary>
-''' The start (J1, J2) and the chip and EVB choice (J3) through frmMain and frmOpenDevice2, with
+''' The start and the chip and EVB choice through frmMain and frmOpenDevice2, with
 ''' the simulated EVB (stubs/SiUSBXp) behind them.
 ''' </summary>
 Public Class StartTests
