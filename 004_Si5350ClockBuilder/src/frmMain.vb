@@ -448,7 +448,6 @@ Public Class frmMain
                     For i = 0 To headerEntries.Count - 1
                         txBxFreqPlanDescription.AppendText(headerEntries.Item(i) + System.Environment.NewLine)
                     Next
-                    Dim x As Integer = 1
                 Catch ex As Exception
                     MakeMsgBox("Cannot parse the register map file. Please check the format of the file and try again.", ex)
                 End Try

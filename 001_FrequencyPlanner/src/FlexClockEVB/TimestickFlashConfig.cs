@@ -41,7 +41,6 @@ namespace FlexClockEVB
             byte value = 0x00;
             int address = 0;
             UInt32 regCount = 0;
-            UInt32 regCounted = 0;
             UInt32 regTotal = 0;
 
             // The first pass counts entries so the total can be written to flash before any entry
