@@ -17,9 +17,9 @@ namespace MCUInterfaceExpanded
             StringBuilder sb;
             using (FileStream fileCheck = new FileStream(filename, System.IO.FileMode.Open))
             {
-                using (SHA1Managed test = new SHA1Managed())
+                using (SHA1Managed sha1 = new SHA1Managed())
                 {
-                    byte[] hash = test.ComputeHash(fileCheck);
+                    byte[] hash = sha1.ComputeHash(fileCheck);
 
                     sb = new StringBuilder(hash.Length);
 

@@ -173,11 +173,11 @@ namespace Si5351
                 // both use the truncated divider.
                 if (planA.fbDivider >= new RationalFraction(4))
                 {
-                    MultiSynthTruncation test = new MultiSynthTruncation(MultiSynthTruncation.SI5350_MAX, planA.fbDivider);
+                    MultiSynthTruncation truncation = new MultiSynthTruncation(MultiSynthTruncation.SI5350_MAX, planA.fbDivider);
 
-                    if (test.IsTruncationNeeded())
+                    if (truncation.IsTruncationNeeded())
                     {
-                        planA.fbDivider = test.Truncate();
+                        planA.fbDivider = truncation.Truncate();
                     }
                     registerValuesA = Multisynth.GetRegisterValues(planA.fbDivider);
                 }
@@ -215,11 +215,11 @@ namespace Si5351
             {
                 if (planB.fbDivider >= new RationalFraction(4))
                 {
-                    MultiSynthTruncation test = new MultiSynthTruncation(MultiSynthTruncation.SI5350_MAX, planB.fbDivider);
+                    MultiSynthTruncation truncation = new MultiSynthTruncation(MultiSynthTruncation.SI5350_MAX, planB.fbDivider);
 
-                    if (test.IsTruncationNeeded())
+                    if (truncation.IsTruncationNeeded())
                     {
-                        planB.fbDivider = test.Truncate();
+                        planB.fbDivider = truncation.Truncate();
                     }
                     registerValuesB = Multisynth.GetRegisterValues(planB.fbDivider);
                 }
