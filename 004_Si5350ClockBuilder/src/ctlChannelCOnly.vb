@@ -181,8 +181,8 @@ Public Class ctlChannelCOnly
         ResetAnswers()
         If clk Is Nothing OrElse drv Is Nothing Then Exit Sub
 
-        fout = If(clk.actualFout, clk.fout)
-        If fout IsNot Nothing Then tbxFreqA.Text = ctlChannelAOnly.PrintFout(fout)
+        fout = clk.actualFout
+        tbxFreqA.Text = ctlChannelAOnly.PrintFout(fout)
         fGetFreq.SetParameters(drv)
         fGetFreq.DriveStrength = drv.driveStrength
         fGetFreq.InitialPhaseOffset_ns = clk.phaseOffsetns
