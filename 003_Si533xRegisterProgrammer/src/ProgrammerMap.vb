@@ -64,17 +64,20 @@ Public Class ProgrammerMap
                 addr = CInt(table.Rows(i)(ADDR_COL_NAME))
                 If addr > 511 Or addr < 0 Then
                     table.Rows(i)(STAT_COL_NAME) = "Address is not 0 to 511"
+                    Continue For
                 End If
 
-                ' The hex text parses to a byte, so "1F" gives 31; "100" throws OverflowException
-                ' and an empty cell throws InvalidCastException, and both are recorded in the row
-                ' status while the loop goes on.
+                ' The hex text parses to a byte, so "1F" gives 31; "100" throws OverflowException,
+                ' "G1" throws FormatException and an empty cell throws InvalidCastException, and all
+                ' are recorded in the row status while the loop goes on.
                 write_value = Byte.Parse(CStr(table.Rows(i)(WRITE_COL_NAME)), Globalization.NumberStyles.HexNumber)
 
                 device.SetAddress(addr)
                 device.Write(write_value)
 
                 table.Rows(i)(STAT_COL_NAME) = "Success"
+            Catch fE As System.FormatException
+                table.Rows(i)(STAT_COL_NAME) = "Invalid write value"
             Catch device_exception as CommunicationException
                 table.Rows(i)(STAT_COL_NAME) = "Communication problem"
                 device.Close()
@@ -113,6 +116,7 @@ Public Class ProgrammerMap
                 addr = CInt(table.Rows(i)(ADDR_COL_NAME))
                 If addr > 511 Or addr < 0 Then
                     table.Rows(i)(STAT_COL_NAME) = "Address is not 0 to 511"
+                    Continue For
                 End If
 
                 device.SetAddress(addr)
@@ -158,6 +162,7 @@ Public Class ProgrammerMap
                 addr = CInt(table.Rows(i)(ADDR_COL_NAME))
                 If addr > 511 Or addr < 0 Then
                     table.Rows(i)(STAT_COL_NAME) = "Address is not 0 to 511"
+                    Continue For
                 End If
 
                 write_val = Byte.Parse(CStr(table.Rows(i)(WRITE_COL_NAME)), Globalization.NumberStyles.HexNumber)
@@ -174,6 +179,8 @@ Public Class ProgrammerMap
                 Else
                     table.Rows(i)(STAT_COL_NAME) = "Success"
                 End If
+            Catch fE As System.FormatException
+                table.Rows(i)(STAT_COL_NAME) = "Invalid write value"
             Catch io_exception As CommunicationException
                 table.Rows(i)(STAT_COL_NAME) = "Communication problem"
                 device.Close()
@@ -274,7 +281,7 @@ Public Class ProgrammerMap
                 End If
 
                 If saveRead Then
-                    If Convert.IsDBNull(table.Rows(i)(READ_COL_NAME)) Then
+                    If Convert.IsDBNull(table.Rows(i)(READ_COL_NAME)) OrElse CStr(table.Rows(i)(READ_COL_NAME)) = "-1" Then
                         Continue For
                     End If
                     ' The output matches what OpenFile parses, so address 16 with value A is

@@ -202,7 +202,7 @@ Public Class RegProgMainTests
         Table().Rows.Add("600", "0")
         Table().Rows.Add("40", "0")
         Run(_form, "btnRead_Click")
-        Assert.Equal("Invalid data format", Table().Rows(0)("status"))
+        Assert.Equal("Address is not 0 to 511", Table().Rows(0)("status"))
         Assert.Equal("7E", Table().Rows(1)("read value"))
         Assert.Equal("Success", Table().Rows(1)("status"))
         Assert.EndsWith("Read complete", Status())
@@ -309,6 +309,7 @@ Public Class RegProgMainTests
         Start()
         Table().Rows.Add("70", "0")
         Run(_form, "btnRead_Click")
+        Table().Rows.Add("71", "5") ' added after the read, so it has no read value to save
         Dim name As String = TempFile()
         Run(_form, "mnuSaveRead_Click")
         Assert.Equal("70,0Ah" & Environment.NewLine, File.ReadAllText(name))
