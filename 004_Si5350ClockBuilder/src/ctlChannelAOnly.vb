@@ -250,6 +250,7 @@ Public Class ctlChannelAOnly
         Dim dpi As Integer
 
         dpi = CInt(g.DpiX)
+        g.Dispose()
 
         If dpi = 96 Then
         Else
