@@ -159,6 +159,10 @@ Public Class ctlChannelAOnly
         Return tmp
     End Function
 
+    Private Sub ctlChannelAOnly_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        fGetFreq.Dispose()
+    End Sub
+
     Private Sub ResetAnswers()
         Me.lblError.Text = ""
         Me.pbxCheck.Visible = False

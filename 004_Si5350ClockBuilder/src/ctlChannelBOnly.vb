@@ -261,6 +261,10 @@ Public Class ctlChannelBOnly
         Me.cbxUseSSC.Enabled = False
     End Sub
 
+    Private Sub ctlChannelBOnly_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        fGetFreq.Dispose()
+    End Sub
+
     Private Sub ResetAnswers()
 
         lblError.Text = ""

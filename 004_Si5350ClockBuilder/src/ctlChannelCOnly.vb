@@ -237,6 +237,9 @@ Public Class ctlChannelCOnly
         ' Spread spectrum stays off until EnableSSC turns it on.
         cbxUseSSC.Enabled = False
     End Sub
+    Private Sub ctlChannelCOnly_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        fGetFreq.Dispose()
+    End Sub
     Private Sub ResetAnswers()
         lblError.Text = ""
         pbxCheck.Visible = False
