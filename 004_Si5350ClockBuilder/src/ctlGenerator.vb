@@ -9,6 +9,7 @@ Public Class ctlGenerator
     ''' </summary>
     Dim fViewPllParams As frmViewPLLParams
     Dim freqPlan As FrequencyPlanner.Si5350Blocks
+    Dim newFontKW As New Drawing.Font("Segoe UI", 7, FontStyle.Regular)
 
     Public Sub New()
         InitializeComponent()
@@ -313,11 +314,8 @@ Public Class ctlGenerator
     ''' repaint of the panel.
     ''' </summary>
     Private Sub pMain_Paint(sender As Object, e As PaintEventArgs) Handles pMain.Paint
-        Dim g As Graphics = Me.CreateGraphics()
+        Dim g As Graphics = e.Graphics
         Dim dpi As Integer = g.DpiX
-        Dim chKWFont As String = "Segoe UI"
-        Dim newFontSizeKW As Integer = 7
-        Dim newFontKW As New Drawing.Font(chKWFont, newFontSizeKW, FontStyle.Regular)
         If dpi <> 96 Then
             lblPinName.Font = newFontKW
             lblEnableChannel.Font = newFontKW

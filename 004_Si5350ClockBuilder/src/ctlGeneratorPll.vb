@@ -7,6 +7,7 @@ Public Class ctlGeneratorPll
 
     '' Copy frequency plan here
     Private freqPlan As FrequencyPlanner.Si5350Blocks
+    Private tFont As New System.Drawing.Font("Segoe UI", 7, FontStyle.Regular)
 
     ''' <summary>
     ''' One details form is created here and reused. ResetForm and SetDetails refresh it and
@@ -385,15 +386,9 @@ Public Class ctlGeneratorPll
     Private Sub pMain_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles pMain.Paint
         ' Catch controls that may not be captured by the parent form's function.
         Dim DPI As Integer
-        Dim tFamily As String
-        Dim tSize As Integer
-        Dim tFont As System.Drawing.Font
-        Dim g As System.Drawing.Graphics = Me.CreateGraphics()
+        Dim g As System.Drawing.Graphics = e.Graphics
         ' DpiX is a Single converted to Integer. It reads 96 at 100% scale and 120 at 125%.
         DPI = g.DpiX
-        tFamily = "Segoe UI"
-        tSize = 7
-        tFont = New System.Drawing.Font(tFamily, tSize, FontStyle.Regular)
         ' DPI basically represents the scale of the screen (via OS).  Using smaller fonts for anything but 96 (100% scale) screens.
         If DPI <> 96 Then
             lblPinName.Font = tFont
