@@ -10,6 +10,7 @@ Partial Public Class ctlGeneratorVCXO
     Dim fViewPllParams As New frmViewPLLParams
     Dim freqPlan As FrequencyPlanner.Si5350Blocks
     Dim chipType As Si5351.Si535xDef
+    Dim fontMetric As New Font("Segoe UI", 7, FontStyle.Regular)
 
 
     Public Sub InitializeChipType(chipType As Si5351.Si535xDef)
@@ -351,10 +352,8 @@ Partial Public Class ctlGeneratorVCXO
     ''' </summary>
     Private Sub pMain_Paint(sender As Object, e As PaintEventArgs) Handles pMain.Paint
         Dim iPixelsPerInch As Integer
-        Dim g As Graphics = Me.CreateGraphics
+        Dim g As Graphics = e.Graphics
         iPixelsPerInch = Math.Round(g.DpiX)
-
-        Dim fontMetric As New Font("Segoe UI", 7, FontStyle.Regular)
 
         If iPixelsPerInch <> 96 Then
             lblPinName.Font = fontMetric
