@@ -288,6 +288,7 @@ Public Class ctlInputConfig
                         tbxXtalA.Text = "27.000000"
                     End If
                     xtalFreqA = config.planA.fin
+                    xtalFreq = config.planA.fin
                     frmSSC.SetParameters(config.planA)
                 End If
 
@@ -305,6 +306,7 @@ Public Class ctlInputConfig
                         tbxXtalC.Text = "27.000000"
                     End If
                     xtalFreqC = config.planA.fin
+                    xtalFreq = config.planA.fin
                     frmSSC.SetParameters(config.planA)
                 Else
                     cbxEnableXtal.Checked = False
@@ -332,6 +334,7 @@ Public Class ctlInputConfig
                         tbxXtalC.Text = "27.000000"
                     End If
                     xtalFreqC = config.planB.fin
+                    xtalFreq = config.planB.fin
                 Else
                     clkinFreq = config.planB.fin
                     cbxEnableXtal.Checked = False
@@ -397,9 +400,9 @@ Public Class ctlInputConfig
             tbxXtalA.Text = PrintFreq(xtalFreq)
             tbxXtalC.Text = PrintFreq(xtalFreq)
             tbxXtalB.Text = PrintFreq(xtalFreq)
-            ' CLKIN is passed as zero here, whereas the CLKIN button passes the stored CLKIN
-            ' frequency.
-            RaiseEvent InputFreqChanged(chipType, GetXtalFrequency(), New FrequencyPlanner.RationalFraction(0))
+            ' CLKIN is passed as zero here except in PLL mode, where the stored CLKIN frequency
+            ' is passed, as the CLKIN button does.
+            RaiseEvent InputFreqChanged(chipType, GetXtalFrequency(), If(chipType.mode = Si5350Mode.PLL, ClkinFrequency, New FrequencyPlanner.RationalFraction(0)))
         End If
     End Sub
 

@@ -268,6 +268,16 @@ Public Class JobTests
             ' CLKIN 50 MHz with the crystal off
             Then_(Sub(f) Nud(f, "nudFreq").Value = 50)
             Run(Input, "btnConfigClkin_Click")
+            ' a crystal chosen after CLKIN leaves the rows' CLKIN as it was: 1/5 of CLKIN is 10 MHz
+            CType(Ctl(Input, "cbxEnableXtal"), CheckBox).Checked = True
+            Then_(Sub(f) Cbx(f, "cbxXtalB").SelectedIndex = 0)
+            Run(Input, "btnConfigXtalA_Click")
+            Then_(Sub(f)
+                      Cbx(f, "cbxFreqInputChoice").SelectedIndex = 3
+                      Nud(f, "nudDenominator").Value = 5
+                  End Sub)
+            Run(Ctl(Gen, "CtlChannel1"), "btnSetFreqA_Click")
+            Assert.Equal("  10.000000000", Text("tbxFreqA", Ctl(Gen, "CtlChannel1")))
             CType(Ctl(Input, "cbxEnableXtal"), CheckBox).Checked = False
         End If
         MakePlan()
