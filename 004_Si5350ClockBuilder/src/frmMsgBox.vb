@@ -9,6 +9,7 @@ Public Class frmMsgBox
 
     '--- Members
     Dim _showDetails As Boolean = False
+    Dim _useDetails As Boolean = True
 
     '=====================================================================
     ' Constructors
@@ -55,6 +56,7 @@ Public Class frmMsgBox
             Return Me.btnDetails.Visible()
         End Get
         Set(ByVal Value As Boolean)
+            _useDetails = Value
             Me.btnDetails.Visible = Value
             Me.rtbDetails.Visible() = Value
         End Set
@@ -62,8 +64,8 @@ Public Class frmMsgBox
 
     Private Sub frmMsgBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.CenterToParent()
-        Me.btnDetails.Visible = True
-        Me.rtbDetails.Visible() = True
+        Me.btnDetails.Visible = _useDetails
+        Me.rtbDetails.Visible() = _useDetails
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
