@@ -314,8 +314,7 @@ Public Class ctlGenerator
     ''' repaint of the panel.
     ''' </summary>
     Private Sub pMain_Paint(sender As Object, e As PaintEventArgs) Handles pMain.Paint
-        Dim g As Graphics = e.Graphics
-        Dim dpi As Integer = g.DpiX
+        Dim dpi As Integer = e.Graphics.DpiX
         If dpi <> 96 Then
             lblPinName.Font = newFontKW
             lblEnableChannel.Font = newFontKW

@@ -386,9 +386,8 @@ Public Class ctlGeneratorPll
     Private Sub pMain_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles pMain.Paint
         ' Catch controls that may not be captured by the parent form's function.
         Dim DPI As Integer
-        Dim g As System.Drawing.Graphics = e.Graphics
         ' DpiX is a Single converted to Integer. It reads 96 at 100% scale and 120 at 125%.
-        DPI = g.DpiX
+        DPI = e.Graphics.DpiX
         ' DPI basically represents the scale of the screen (via OS).  Using smaller fonts for anything but 96 (100% scale) screens.
         If DPI <> 96 Then
             lblPinName.Font = tFont

@@ -352,8 +352,7 @@ Partial Public Class ctlGeneratorVCXO
     ''' </summary>
     Private Sub pMain_Paint(sender As Object, e As PaintEventArgs) Handles pMain.Paint
         Dim iPixelsPerInch As Integer
-        Dim g As Graphics = e.Graphics
-        iPixelsPerInch = Math.Round(g.DpiX)
+        iPixelsPerInch = Math.Round(e.Graphics.DpiX)
 
         If iPixelsPerInch <> 96 Then
             lblPinName.Font = fontMetric
