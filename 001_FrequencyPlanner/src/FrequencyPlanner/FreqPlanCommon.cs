@@ -146,9 +146,12 @@ namespace FrequencyPlanner {
 			clockParams.muxOutFb = this.muxOutFb;
 			clockParams.muxOutRef = this.muxOutRef;
 			clockParams.order = this.order;
-			// Array.Clone copies only the array, so the clone holds the same OutputClockComponents
-			// objects as this plan.
-			clockParams.outClks = (OutputClockComponents[])this.outClks.Clone();
+			// Each output clock is cloned too, so the clone's outputs can change without the plan's.
+			clockParams.outClks = new OutputClockComponents[this.outClks.Length];
+			for (int i = 0; i < this.outClks.Length; i++)
+			{
+				clockParams.outClks[i] = (OutputClockComponents)this.outClks[i].Clone();
+			}
 			clockParams.pfdInFrac = (RationalFraction)this.pfdInFrac.Clone();
 			clockParams.useInternalFB = this.useInternalFB;
 			clockParams.usePLL = this.usePLL;
