@@ -16,12 +16,13 @@ namespace FrequencyPlanner
         public static UInt64 SI5350_MAX_NVM = 65535;
 
         /// <summary>
-        /// This is static and shared by every instance. Only the two-argument constructor changes
-        /// it, and nothing resets it to the Si5338 value.
+        /// This is static and shared by every instance built with the one-argument constructor.
+        /// The two-argument constructor keeps its own limit and leaves this one as it is.
         /// </summary>
         public static UInt64 FRACTION_MAX = MultiSynthTruncation.SI5338_MAX;
 
         public RationalFraction fraction;
+        private UInt64 maximum;
 
         /// <method name="Constructor: MultiSynthTruncation(RationalFraction f)">
         /// <summary>
@@ -31,12 +32,13 @@ namespace FrequencyPlanner
         /// <param name="f">Divider desired for a multisynth</param>
         public MultiSynthTruncation(RationalFraction f)
         {
+            maximum = MultiSynthTruncation.FRACTION_MAX;
             fraction = f;
         }
 
         public MultiSynthTruncation(UInt64 useThisMaximum, RationalFraction f)
         {
-            MultiSynthTruncation.FRACTION_MAX = useThisMaximum;
+            maximum = useThisMaximum;
             fraction = f;
         }
 
@@ -58,11 +60,11 @@ namespace FrequencyPlanner
             UInt64 den = this.fraction.d;
 
             // Only n and d are compared with the limit; the whole part w is not checked.
-            if (num > MultiSynthTruncation.FRACTION_MAX)
+            if (num > this.maximum)
             {
                 return true;
             }
-            if (den > MultiSynthTruncation.FRACTION_MAX)
+            if (den > this.maximum)
             {
                 return true;
             }
@@ -90,7 +92,7 @@ namespace FrequencyPlanner
             // Halving both keeps roughly the same ratio. E.g. with limit 65535, n=100000 and
             // d=150000 halve twice to 25000/37500, still exactly 2/3; odd values lose their low
             // bit.
-            while ((n > MultiSynthTruncation.FRACTION_MAX) || (d > MultiSynthTruncation.FRACTION_MAX))
+            while ((n > this.maximum) || (d > this.maximum))
             {
                 n = n / 2;
                 d = d / 2;

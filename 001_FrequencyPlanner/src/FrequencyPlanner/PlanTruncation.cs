@@ -61,8 +61,6 @@ namespace FrequencyPlanner
             {
                 if (desired.clocks.GetChannel(index).isEnabled)
                 {
-                    // This constructor overwrites the shared static limit, which then also applies
-                    // to later instances built with the one-argument constructor.
                     MultiSynthTruncation mt = new MultiSynthTruncation(maxNumber, desired.clocks.GetChannel(index).divider);
                     if (mt.IsTruncationNeeded())
                     {

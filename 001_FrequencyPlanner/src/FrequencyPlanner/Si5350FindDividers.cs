@@ -1757,8 +1757,8 @@ namespace FrequencyPlanner
 			RationalFraction intID,
 			RationalFraction pfdToUse)
 		{
-			// FRACTION_MAX is static and shared by every MultiSynthTruncation, so it is set on
-			// each call to make the check below use the Si5350 limit.
+			// FRACTION_MAX is static and shared by every one-argument MultiSynthTruncation, so it
+			// is set on each call to make the check below use the Si5350 limit.
 			MultiSynthTruncation.FRACTION_MAX = MultiSynthTruncation.SI5350_MAX;
 			RationalFraction fvco = bestFout * intID;
 			long temp1 = 0;
