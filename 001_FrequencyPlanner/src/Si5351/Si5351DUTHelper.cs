@@ -155,8 +155,6 @@ namespace Si5351
             Multisynth.IDRegisters registerValuesA = new Multisynth.IDRegisters();
             Multisynth.IDRegisters registerValuesB = new Multisynth.IDRegisters();
    
-            dut.WriteSetting(BitField51.xo_reflos_mask, 1);
-            
             if (planA == null)
             {
                 dut.WriteSetting(BitField51.fba_int, 0);
