@@ -68,7 +68,7 @@ Namespace Si5351NVMWizard
             ElseIf Not _plan.CheckPhaseOffsetNVMRule() Then
                 msg = "The NVM file cannot be created: an output has an initial phase offset. Set every phase offset to 0 ns and create the frequency plan again."
             ElseIf Not _plan.CheckSSCCenterSpreadNVMRule() Then
-                msg = "The NVM file cannot be created: center spread cannot be stored in NVM. Use down spread or disable spread spectrum and create the frequency plan again."
+                msg = "The NVM file cannot be created: PLL A and PLL B cannot both use center spread in NVM. Use down spread or disable spread spectrum on one of them and create the frequency plan again."
             ElseIf Not _plan.CheckFSforClocks3to6() Then
                 msg = "The NVM file cannot be created: only clocks 0 to 2 can use an FS frequency in NVM."
             ElseIf Not _nvmDut.IsThereEnoughNVMSpace() Then

@@ -116,16 +116,13 @@ namespace FrequencyPlanner
         }
 
         /// <summary>
-        /// Returns false as soon as either plan uses center spread; null plans are skipped.
+        /// Returns false only when both plans use center spread; a null plan uses none.
         /// </summary>
         public bool CheckSSCCenterSpreadNVMRule()
         {
             //2 SSC plls cannot both be in center spread
-            if (planA != null && planA.sscDir == Si5351.Si5351DUT.SpreadDirection.Center)
-            {
-                return false;
-            }
-            if (planB != null && planB.sscDir == Si5351.Si5351DUT.SpreadDirection.Center)
+            if (planA != null && planA.sscDir == Si5351.Si5351DUT.SpreadDirection.Center
+                && planB != null && planB.sscDir == Si5351.Si5351DUT.SpreadDirection.Center)
             {
                 return false;
             }
