@@ -37,5 +37,25 @@ namespace LibrariesTests
                 }
             }
         }
+
+        [Fact]
+        public void FreqPlanComponents_Clone_ChangingTheClonesOutputLeavesTheOriginal()
+        {
+            var plan = new FreqPlanComponents(new RationalFraction(25000000L), new RationalFraction(25000000L),
+                new RationalFraction(2500000000L), 1);
+            var clone = (FreqPlanComponents)plan.Clone();
+            clone.GetOutputChannel(0).dividerOD = 4;
+            Assert.Equal(1, plan.GetOutputChannel(0).dividerOD);
+        }
+
+        [Fact]
+        public void MultiSynthTruncation_SmallerLimitOnOneObject_LeavesTheSharedLimit()
+        {
+            // 10 1/2000003: its denominator is over the Si5350 limit and under the Si5338 one.
+            var divider = new RationalFraction { w = 10, n = 1, d = 2000003 };
+            MultiSynthTruncation.FRACTION_MAX = MultiSynthTruncation.SI5338_MAX;
+            Assert.True(new MultiSynthTruncation(MultiSynthTruncation.SI5350_MAX, divider).IsTruncationNeeded());
+            Assert.False(new MultiSynthTruncation(divider).IsTruncationNeeded());
+        }
     }
 }

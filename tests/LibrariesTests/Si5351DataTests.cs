@@ -92,6 +92,9 @@ namespace LibrariesTests
             int ctrl0 = (integer ? 0x40 : 0) | (clk0.pllSource == Si5350OutputClock.PllLocation.PLLB ? 0x20 : 0) | 0x0C | 0x03;
             Assert.Equal(ctrl0, dut.ReadRegister(16));
             AssertBlock(dut, 26, MultisynthBytes(blocks.planA.fbDivider));
+            // Generator mode on the crystal: its loss of signal stays unmasked, CLKIN's is masked.
+            Assert.Equal(0L, dut.ReadSetting(BitField51.xo_reflos_mask));
+            Assert.Equal(1L, dut.ReadSetting(BitField51.cmos_reflos_mask));
         }
     }
 }

@@ -10,9 +10,10 @@ Public Class NVMWizardTests
     ''' <summary>
     ''' Starts the program with an Si5351A (QFN), plans CLK0 = 100 kHz (R divider 4, so the
     ''' FIX-type register 44 is set) with this phase offset and runs the wizard with I2C address
-    ''' 0x62, saving to file. Returns the program and the messages shown.
+    ''' 0x62, saving to file, with CLK0 on a 0.5 % center spread if asked. Returns the program and
+    ''' the messages shown.
     ''' </summary>
-    Private Function RunWizard(phaseOffsetNs As Decimal, file As String, ByRef messages As List(Of String)) As frmMain
+    Private Function RunWizard(phaseOffsetNs As Decimal, file As String, ByRef messages As List(Of String), Optional centerSpread As Boolean = False) As frmMain
         Dim answerer As DialogAnswerer = Nothing
         Dim choosePart As Action(Of Form) = Ui.ChooseChip(ChipTypeOption.Si5351A_I2C_QFN, False)
         Dim created As Boolean = False
@@ -21,6 +22,10 @@ Public Class NVMWizardTests
                 If TypeOf f Is frmAddFreqAdv Then
                     CType(Ctl(f, "nudFreq"), NumericUpDown).Value = 0.1D
                     CType(Ctl(f, "nudPhaseOffset"), NumericUpDown).Value = phaseOffsetNs
+                    Run(f, "btnOK_Click")
+                ElseIf TypeOf f Is frmConfigSSC Then
+                    CType(Ctl(f, "cbxDirection"), ComboBox).SelectedIndex = 2
+                    CType(Ctl(f, "nudSpreadAmount"), NumericUpDown).Value = 0.5D
                     Run(f, "btnOK_Click")
                 ElseIf TypeOf f Is Si5351NVMWizard._51NVMWizard Then
                     ' Clicked once, posted so that the dialogs it opens get this timer's ticks;
@@ -45,6 +50,10 @@ Public Class NVMWizardTests
 
         Dim main As frmMain = StartMain()
         Dim gen As Object = Ctl(main, "ctlGen")
+        If centerSpread Then
+            Run(Ctl(gen, "CtlInputConfig1"), "btnConfigSSC_Click")
+            CType(Ctl(Ctl(gen, "CtlChannel0"), "cbxUseSSC"), CheckBox).Checked = True
+        End If
         Run(Ctl(gen, "CtlChannel0"), "btnSetFreqA_Click")
         Run(gen, "btnGetPlan_Click")
         CType(Ctl(main, "mnuCreateNVM"), MenuItem).PerformClick()
@@ -90,5 +99,17 @@ Public Class NVMWizardTests
             Assert.Equal({"The NVM file cannot be created: an output has an initial phase offset. Set every phase offset to 0 ns and create the frequency plan again."}, messages)
             Assert.False(IO.File.Exists(file))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Wizard_SavesPlanWithCenterSpreadOnOnePll()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".nvm")
+        Dim messages As List(Of String) = Nothing
+        Using main As frmMain = RunWizard(0, file, messages, True)
+            Assert.Equal(Si5351DUT.SpreadDirection.Center, CType(Ctl(Ctl(main, "ctlGen"), "FrequencyPlan"), FrequencyPlanner.Si5350Blocks).planA.sscDir)
+            Assert.Empty(messages)
+            Assert.True(IO.File.Exists(file))
+        End Using
+        IO.File.Delete(file)
     End Sub
 End Class
